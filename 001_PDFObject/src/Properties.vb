@@ -361,7 +361,7 @@ Public Module Properties
                 ' final chunk.
                 If (LenTrimableChars + 1) = intLenTexto Then NlenTrimable = True
 
-                arrPosTextSize = TextSize(InText.Substring(0, LenTrimableChars + 1), mainFont.a, mainFont.tamaño)
+                arrPosTextSize = TextSize(InText.Substring(0, LenTrimableChars + 1), mainFont.Fuente, mainFont.tamaño)
                 LenActualPanelToEscribir = arrPosTextSize(0) + mainPara.Sangria(False) + _
             mainPara.Sangria(True)
 
@@ -397,14 +397,14 @@ Public Module Properties
 
             Loop
 
-            ' FirstLineHeight excludes InterSpace(True), which is added only to the first
+            ' FirstLineHeight excludes Espaciado(True), which is added only to the first
             ' line's height. Later lines get the interline rule, and the last of them also
-            ' InterSpace(False).
+            ' Espaciado(False).
             If MFirstLine(numLine) Then
 
                 FirstLineHeight = Math.Max(arrPosTextSize(1), heightMaxFont)
 
-                heightMaxFont += mainPara.InterSpace(True)
+                heightMaxFont += mainPara.Espaciado(True)
 
             Else
 
@@ -416,7 +416,7 @@ Public Module Properties
 
                 End Select
 
-                If NlenTrimable Then heightMaxFont += mainPara.InterSpace(False)
+                If NlenTrimable Then heightMaxFont += mainPara.Espaciado(False)
 
             End If
 

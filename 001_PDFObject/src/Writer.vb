@@ -38,7 +38,7 @@ Public Class Writer
                 ' Offsets are byte counts, valid because writeText emits one byte per
                 ' character. Entry 0 stays for the free-list head.
                 refTable(i + 1) = filePos
-                filePos = filePos + writeObjContent(PDFfile(i), ioFile)
+                filePos = filePos + writeObjContent(PDFfile.objPDF(i), ioFile)
 
             Next i
 

@@ -1,5 +1,6 @@
 Imports System.Drawing
 Imports System.IO
+Imports PDFObject.Writer
 
 ''' <summary>
 ''' Builds the PDF as an in-memory list of objects numbered in creation order. Paragraphs, images
@@ -191,7 +192,7 @@ Public Class objFile
             Select Case paragraphProp.Alineacion
                 ' Justified is treated as left. Every branch leaves _pos(0) at the image's right
                 ' edge, measured from the left margin.
-                Case Properties.ParagAligne.Left, Properties.ParagAligne.Justicado
+                Case Properties.ParagAligne.Left, Properties.ParagAligne.Justify
                     _posX = .margen_left
                     _pos(0) = _sizeWidth
                 Case Properties.ParagAligne.Center
@@ -225,6 +226,19 @@ Public Class objFile
 
         Return result
     End Function
+    ''' <summary>
+    ''' Opens a new page under the pages tree and makes it the current page. Size and margins (cm:
+    ''' left, right, top, bottom) are set once on the page; writing starts again at its top-left.
+    ''' </summary>
+    Public Sub AddPage(ByVal tamaño As Properties.PageSize, ByVal m_izq As Single, ByVal m_der As Single, ByVal m_sup As Single, ByVal m_inf As Single)
+        _newPage = AddOneObject(obj.tipo.page, _pagestree)
+        _newPage.objPage.PageSize(m_izq, m_der, m_sup, m_inf) = tamaño
+        ' The next text opens its own container on this page instead of the previous page's one.
+        _content = Nothing
+        _pos(0) = 0
+        _pos(1) = 0
+        _remainEspaciado = 0
+    End Sub
     Public Function AddParagraph(ByVal TextToProcess As String, ByVal paragraphProp As parrafo, ByVal fontProp As fuente, Optional ByVal ErrMesage As String = Nothing) As Boolean
         Dim result As Boolean = True
         Dim _containerHeight As Integer             'indica el alto del renglon del panel

@@ -4,7 +4,7 @@ Public Class GMaps
 
     Private ReadOnly Property BaseURL As String
         Get
-            Return "https://maps.googleapis.com/maps/api/geocode/json?address="
+            Return My.Settings.BaseURL
         End Get
     End Property
 

@@ -17,6 +17,7 @@ Partial Module SASID_A_p
         Dim Cargado As New LoadAssemblies
 
         If Cargado.Load("SASID") Then
+            splash.SetVersion(GetOpenerVersion())
             Open()
         Else
             ' The unblock hint appears only when this code's text occurs anywhere in LoadedError.

@@ -108,7 +108,7 @@ Friend Module StyleMng
                 End Property
                 Public Shared ReadOnly Property Alineacion() As PDFObject.Properties.ParagAligne
                     Get
-                        Return PDFObject.Properties.ParagAligne.Centered
+                        Return PDFObject.Properties.ParagAligne.Center
                     End Get
                 End Property
                 Public Shared ReadOnly Property Interlineado() As PDFObject.Properties.ParagInterline
@@ -162,7 +162,7 @@ Friend Module StyleMng
                 End Property
                 Public Shared ReadOnly Property Alineacion() As PDFObject.Properties.ParagAligne
                     Get
-                        Return PDFObject.Properties.ParagAligne.Justified
+                        Return PDFObject.Properties.ParagAligne.Justify
                     End Get
                 End Property
                 Public Shared ReadOnly Property Interlineado() As PDFObject.Properties.ParagInterline

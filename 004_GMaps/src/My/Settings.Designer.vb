@@ -43,6 +43,15 @@ Namespace My
                 Return defaultInstance
             End Get
         End Property
+        
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("https://maps.googleapis.com/maps/api/geocode/json?address=")>  _
+        Public ReadOnly Property BaseURL() As String
+            Get
+                Return CType(Me("BaseURL"),String)
+            End Get
+        End Property
     End Class
 End Namespace
 
