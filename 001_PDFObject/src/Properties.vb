@@ -306,6 +306,24 @@ Public Module Properties
     End Enum
 
     ''' <summary>
+    ''' Arguments of objFile.parrafo: Interlineado(conExacto), Sangria(Derecha) and
+    ''' Espaciado(Superior). Both indents are left indents; Before is the upper spacing.
+    ''' </summary>
+    Public Enum TextLine As Integer
+        Simple = 1
+    End Enum
+
+    Public Enum TextPosition As Integer
+        FirstPartBlock = 0
+        LeftBlock = 0
+    End Enum
+
+    Public Enum TextSide As Integer
+        Before = -1
+        After = 0
+    End Enum
+
+    ''' <summary>
     ''' Wraps Texto into lines that fit inPanel.boundaryWidth after both indents. Each output
     ''' array gets one entry per line: text, left offset and flags, where only MFirstLine(0) is
     ''' True and MInLine is always False. Returns {x after the last line, posY plus the sum of

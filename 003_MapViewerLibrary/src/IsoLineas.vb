@@ -74,6 +74,28 @@ Public Class IsoLineas
     Private MZ(0, 0) As Double
 
     ''' <summary>
+    ''' posX0Y0 is the lower-left grid corner and posX1Y1 the upper-right one. MatrixZ is indexed
+    ''' (row = Y, column = X); its smallest and largest values bound the color scale.
+    ''' </summary>
+    Public Sub New(withName As String, posX0Y0 As Coordenada, posX1Y1 As Coordenada, deltaX As Double, deltaY As Double, ByRef MatrixZ As Double(,), startColor As HSV, endColor As HSV, InterpolaBilineal As Boolean)
+        _name = withName
+        _maxSupIzq = New Coordenada(posX1Y1.Latitud, posX0Y0.Longitud)
+        _minInfDer = New Coordenada(posX0Y0.Latitud, posX1Y1.Longitud)
+        _deltaX = deltaX
+        _deltaY = deltaY
+        MZ = MatrixZ
+        _startColor = startColor
+        _endColor = endColor
+        _interBilineal = InterpolaBilineal
+        minMax = {Double.MaxValue, Double.MinValue}
+        For Each v As Double In MatrixZ
+            minMax(0) = Math.Min(minMax(0), v)
+            minMax(1) = Math.Max(minMax(1), v)
+        Next
+        AllGood = True
+    End Sub
+
+    ''' <summary>
     ''' Esquina superior Izquierda del recuadro dibujado
     ''' </summary>
     ''' <remarks></remarks>

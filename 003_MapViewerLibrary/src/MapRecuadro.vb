@@ -33,6 +33,29 @@ Public Class MapRecuadro
         OnRecuadroZoomChanged(Nothing)
     End Sub
 
+    ''' <summary>
+    ''' delta is a share of the span upper-left minus lower-right. Each corner moves by it toward
+    ''' the centre, so a positive share zooms in and a negative one zooms out.
+    ''' </summary>
+    Public Sub VerticalZoom(delta As Coordenada)
+        _esqSupIzq.Latitud -= delta.Latitud
+        _esqSupIzq.Longitud -= delta.Longitud
+        _esqInfDer.Latitud += delta.Latitud
+        _esqInfDer.Longitud += delta.Longitud
+        OnRecuadroZoomChanged(Nothing)
+    End Sub
+
+    ''' <summary>
+    ''' Shifts the whole box by delta, keeping its size.
+    ''' </summary>
+    Public Sub MoveSuperiorIzquierda(delta As Coordenada)
+        _esqSupIzq.Latitud += delta.Latitud
+        _esqSupIzq.Longitud += delta.Longitud
+        _esqInfDer.Latitud += delta.Latitud
+        _esqInfDer.Longitud += delta.Longitud
+        OnRecuadroSizeChanged(Nothing)
+    End Sub
+
     Public Sub New()
 
     End Sub
@@ -79,7 +102,9 @@ Public Class MapRecuadro
         End Get
         Set(value As Coordenada)
 
-            _esqSupIzq.Longitud = value.Longitud + _tamaño.Height / _tamaño.Width * (_esqSupIzq.Latitud - value.Latitud)
+            ' Takes the latitude; the longitude follows the pixel aspect ratio, as in CenterToCords.
+            _esqInfDer.Latitud = value.Latitud
+            _esqInfDer.Longitud = _tamaño.Width / _tamaño.Height * (_esqSupIzq.Latitud - value.Latitud) + _esqSupIzq.Longitud
 
         End Set
     End Property

@@ -208,6 +208,10 @@ Public Class MapViewer
 
         Return New Coordenada(esta, ello)
     End Function
+    Private Sub CruzEnCoord(punto As Coordenada)
+        ' Marks the exact pixel of the coordinate with a small cross.
+        DrawPointAsCross(MapPicture, CoordenadaToPixel(punto.Latitud, punto.Longitud))
+    End Sub
     Private Function FactorCordenadaPixel() As Coordenada
         'Funcion que determina la relacion de coordenadas a pixeleare
         With RecuadroMapa.Delta

@@ -12,6 +12,19 @@ Public Class SelectedDot
         DotSelected = InDot
         _DotImage = Nothing
     End Sub
+    ''' <summary>
+    ''' Draws the dot as a red disc 9 px wide centred on the point; SupIzq becomes the coordinate
+    ''' of the image's top-left pixel.
+    ''' </summary>
+    Public Sub Load_Image(ByVal FactorCordenadaPixel As FactorCordenada_A_Pixel, ByVal CoordenadaToPixel As Coordenada_A_Pixel, ByVal PixelToCoordenada As Pixel_A_Coordenada)
+        Dim factor As Coordenada = FactorCordenadaPixel.Invoke()
+        Dim centro As Point = CoordenadaToPixel.Invoke(DotSelected.Latitud, DotSelected.Longitud, factor.Latitud, factor.Longitud)
+        _SupIzq = PixelToCoordenada.Invoke(New Point(centro.X - 4, centro.Y - 4), factor)
+        _DotImage = New Bitmap(9, 9)
+        Using G As Graphics = Graphics.FromImage(_DotImage)
+            G.FillEllipse(Brushes.Red, 0, 0, 8, 8)
+        End Using
+    End Sub
     Public ReadOnly Property Punto As Coordenada
         Get
             Return DotSelected

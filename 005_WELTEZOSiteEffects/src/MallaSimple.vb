@@ -2,7 +2,6 @@ Imports WELTEZO.FileTypes
 Imports Crisis.Geometry
 
 <System.CLSCompliant(True)> Public Class MallaSimple
-    Implements IMallaEfectosSitio
 
 
     ''' <summary>
@@ -28,21 +27,21 @@ Imports Crisis.Geometry
     ''' <summary>
     ''' Numero de periodos en la malla de la FT
     ''' </summary>
-    ReadOnly Property NumPeriodos() As Integer Implements IMallaEfectosSitio.NumPeriodos
+    ReadOnly Property NumPeriodos() As Integer
         Get
             If mvarPeriodos Is Nothing Then Return 0
             Return UBound(mvarPeriodos)
         End Get
     End Property
 
-    Public Sub Close() Implements IMallaEfectosSitio.Close
+    Public Sub Close()
         mvarTs.Clear()
         ReDim mvarPeriodos(-1)
         ReDim mvarAmpli(-1)
         mvarArchivoBase = ""
     End Sub
 
-    Public Function GetSiteEffectsFromGrid(punto As Crisis.Geometry.PointType, PeriodosDeseados() As Double) As IREfectosSitio Implements IMallaEfectosSitio.GetSiteEffectsFromGrid
+    Public Function GetSiteEffectsFromGrid(punto As Crisis.Geometry.PointType, PeriodosDeseados() As Double) As IREfectosSitio
 
         ' A single acceleration level at index 1, with 0 as a placeholder, so the returned FT
         ' does not vary with acceleration.
@@ -103,14 +102,14 @@ Imports Crisis.Geometry
     End Function
 
 
-    Public ReadOnly Property MyGridHeader As GridHeader Implements IMallaEfectosSitio.MyGridHeader
+    Public ReadOnly Property MyGridHeader As GridHeader
         Get
             Return mvarTs.MyGridHeader
         End Get
 
     End Property
 
-    Public Function OpenRead(ByVal archivoBase As String) As System.Collections.ArrayList Implements IMallaEfectosSitio.OpenRead
+    Public Function OpenRead(ByVal archivoBase As String) As System.Collections.ArrayList
         Dim toret As New ArrayList
 
         ' Both the .grd and .ft files must exist; missing ones are reported together and
@@ -155,7 +154,7 @@ Imports Crisis.Geometry
     ''' que el edificio descansa sobre suelo medio. Así, el periodo de sitio es fijo,
     ''' que es el pasado por la malla, a todo punto donde se inquiera.
     ''' </summary>
-    ReadOnly Property PeriodoDeSitio(posicion As PointType) As Double Implements IMallaEfectosSitio.PeriodoDeSitio
+    ReadOnly Property PeriodoDeSitio(posicion As PointType) As Double
         Get
             ' The same site period is returned for every position.
             Return 0.5

@@ -771,7 +771,20 @@ Public Module Drawer
 
     End Function
 
+    ''' <summary>
+    ''' Transparent bitmap of Image_withVariation's size with a shaded mark at the column where val
+    ''' falls on the scale from minVal to maxVal (the same interpolation, solved for the column).
+    ''' </summary>
+    Public Function Image_showVariation(tamaño As Size, minVal As Double, maxVal As Double, val As Double, Optional ByVal InterpolaLineal As Boolean = True) As Bitmap
+        Dim ReturnValue As New Bitmap(tamaño.Width - 1, tamaño.Height - 1)
+        Dim x As Integer = Math.Max(0, Math.Min(ReturnValue.Width - 1, OperacionLibrary.Operacion.Interpola(0, ReturnValue.Width - 1, minVal, maxVal, val, InterpolaLineal)))
 
+        Using g As Graphics = Graphics.FromImage(ReturnValue), sombra As New SolidBrush(Color.FromArgb(96, Color.Black))
+            g.FillRectangle(sombra, x - 3, 0, 7, ReturnValue.Height)
+            g.DrawLine(Pens.Black, x, 0, x, ReturnValue.Height)
+        End Using
 
+        Return ReturnValue
+    End Function
 
 End Module

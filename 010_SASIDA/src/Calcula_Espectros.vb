@@ -16,6 +16,7 @@ Public Class Calcula_Espectros
     Public Function CalculaLomas(ByRef UsingNorvaDex As NorvaDex.Esp, ByRef IncluirMalla() As Boolean) As Double(,)
         Dim nVar As Integer
         Dim MEsp(,) As Double
+        Dim mY As Integer
 
         MEsp = CalculaVariacion(UsingNorvaDex, IncluirMalla, NTC16_MO_v1_Esp.Parametro.Ts)
         Dim mXUBound As Integer
@@ -79,12 +80,12 @@ Public Class Calcula_Espectros
 
         NTC_16 = New NTC16_MO_v1_Esp(UsingNorvaDex, ED_NTC16v1.IncluirMalla, ED_NTC16v1.PLongitud, ED_NTC16v1.PLatitud, ED.Vector, ED_NTC16v1.Grupo, ED_NTC16v1.Q, ED_NTC16v1.FRegular, ED_NTC16v1.R, ED_NTC16v1.k1, ED.ForzarTs)
         With NTC_16
-            ' Elastico reads EPUItem, NormaTitulos1a3 reads Get_Esp(False), and every other type
-            ' reads Get_Esp(True).
+            ' PeligroUniforme reads EPUItem, DeDiseño reads Get_Esp(False), and every other type
+            ' (ElasticoSinModificar) reads Get_Esp(True).
             Select Case tipoEspectro
-                Case Espectro.tipoEspectro.Elastico
+                Case Espectro.tipoEspectro.PeligroUniforme
                     Esp = .EPUItem.Get_Esp()
-                Case Espectro.tipoEspectro.NormaTitulos1a3
+                Case Espectro.tipoEspectro.DeDiseño
                     Esp = .Get_Esp(False)
                 Case Else
                     Esp = .Get_Esp(True)

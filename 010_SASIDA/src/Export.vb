@@ -396,7 +396,7 @@ Public Class Export
         Dim tipoEspectro As String
         Dim doc As New objFile
         Dim par As New objFile.parrafo
-        Dim txt As New objFile.fuente(Properties.TextFont.Courier, 12)
+        Dim txt As New objFile.fuente(Properties.TextFont.Helvetica, 12)
         Dim writer As New Writer()
         Dim tbl As objFile.table
         Dim texto As String
@@ -416,7 +416,7 @@ Public Class Export
         End With
         Try
             'Página No.1
-            doc.AddPage(Properties.PageSize.Carta, 3, 3, 2, 2)
+            doc.AddPage(Properties.PageSize.Letter, 3, 3, 2, 2)
             doc.setHeaderFooterLimits(1.2, 1.2)
             ' txt and par are reused for every header, paragraph and table, so each section resets
             ' the settings it depends on before adding content.
@@ -485,7 +485,7 @@ Public Class Export
             End With
             texto = "Coordenadas"
             doc.AddParagraph(texto, par, txt)
-            txt.fuente = Properties.TextFont.HelveticaBold
+            txt.fuente = Properties.TextFont.Helvetica_Bold
             With par
                 .Alineacion = Properties.ParagAligne.center
                 .Espaciado(TextSide.Before) = 3
@@ -525,7 +525,7 @@ Public Class Export
                 End With
                 texto = "Factores sísmicos"
                 doc.AddParagraph(texto, par, txt)
-                txt.fuente = Properties.TextFont.HelveticaBold
+                txt.fuente = Properties.TextFont.Helvetica_Bold
                 With par
                     .Alineacion = Properties.ParagAligne.center
                     .Espaciado(TextSide.Before) = 3
@@ -565,7 +565,7 @@ Public Class Export
             End With
             texto = "Parámetros sísmicos"
             doc.AddParagraph(texto, par, txt)
-            txt.fuente = Properties.TextFont.HelveticaBold
+            txt.fuente = Properties.TextFont.Helvetica_Bold
             With par
                 .Alineacion = Properties.ParagAligne.center
                 .Espaciado(TextSide.Before) = 3
@@ -602,7 +602,7 @@ Public Class Export
             texto = " "
             doc.AddParagraph(texto, par, txt)
             With txt
-                .fuente = Properties.TextFont.HelveticaOblique
+                .fuente = Properties.TextFont.Helvetica_Oblique
                 .tamaño = StyleMng.PDF.Texto.Fuente.FuenteTamaño
             End With
             With par
@@ -666,7 +666,7 @@ Public Class Export
                 texto = "1/2"
                 doc.AddFooter(texto, par, txt)
                 'Página No.2
-                doc.AddPage(Properties.PageSize.Carta, 3, 3, 2, 2)
+                doc.AddPage(Properties.PageSize.Letter, 3, 3, 2, 2)
                 doc.setHeaderFooterLimits(1.2, 1.2)
                 With txt
                     .fuente = StyleMng.PDF.Texto.Fuente.Tipo
@@ -693,7 +693,7 @@ Public Class Export
                 End With
                 texto = "Espectro " & tipoEspectro
                 doc.AddParagraph(texto, par, txt)
-                txt.fuente = Properties.TextFont.HelveticaBold
+                txt.fuente = Properties.TextFont.Helvetica_Bold
                 txt.tamaño = 12
                 With par
                     .Alineacion = Properties.ParagAligne.center
@@ -952,6 +952,16 @@ Public Class Export
         CSV = 2
     End Enum
 
+    Public Enum exportError
+        NoError = 0
+        Cancel = 1
+        GeneralError = 2
+        PDF = 3
+        PDFWrite = 4
+        Txt = 5
+        CSV = 6
+    End Enum
+
     Public Structure ParamSismicos
         Private _item() As paramItem
         Public ReadOnly Property Count As Integer
@@ -982,6 +992,16 @@ Public Class Export
                 Return _item
             End Get
         End Property
+
+        ''' <summary>
+        ''' Appends a parameter; its unit is derived from the name unless paramUnidad is given.
+        ''' </summary>
+        Public Sub Add(ByVal paramName As String, ByVal paramValue As String, ByVal paramUnidad As String)
+            Dim nuevo As New paramItem(paramName, paramValue)
+            If paramUnidad <> Nothing Then nuevo.Unidad = paramUnidad
+            ReDim Preserve _item(Count)
+            _item(_item.Length - 1) = nuevo
+        End Sub
 
         Public Structure paramItem
             Private _paramName As String

@@ -55,7 +55,7 @@ Public Class Export_Esp
                         BdExport = _export.ToPDF("NTC-DS 2016", out_codigoMalla, out_Lat, out_Long, _
                                      out_fs, out_sitio, out_mapa, out_matrizdata, True)
                     End If
-                Case Export.exportFormat.TXT
+                Case Export.exportFormat.TabTXT
                     If out_dir <> Nothing Then
                         BdExport = _export.ToTXT("NTC-DS 2016", out_codigoMalla, out_dir, out_Lat, out_Long, _
                                      out_fs, out_sitio, out_matrizdata, True)

@@ -101,8 +101,8 @@ Partial Public Class NTC04
                                 ' reaches nVrtx. If the file ends partway through a record,
                                 ' nothing is added for it.
                                 i += 1
-                                Dim abs As Double = CDouble(.ReadDouble)
-                                Dim ord As Double = CDouble(.ReadDouble)
+                                Dim abs As Double = CDbl(.ReadDouble)
+                                Dim ord As Double = CDbl(.ReadDouble)
                                 ' The first double goes into the second Verti slot, which
                                 ' FabricEsp fills with latitude.
                                 mVerti(i - 1) = New Verti(ord, abs)

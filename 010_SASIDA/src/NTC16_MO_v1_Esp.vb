@@ -514,12 +514,13 @@ Public Class NTC16_MO_v1_Esp
             If Length > 0 Then
                 Dim VectorLength As Integer = UBound(EPUArray, 1)
                 Dim ItemsLength As Integer = UBound(EPUArray, 2)
-                ReDim Get_Esp(VectorLength, ItemsLength)
+                Dim copia(VectorLength, ItemsLength) As Double
                 For i As Integer = 0 To VectorLength
                     For j As Integer = 0 To ItemsLength
-                        Get_Esp(i, j) = EPUArray(i, j)
+                        copia(i, j) = EPUArray(i, j)
                     Next
                 Next
+                Get_Esp = copia
             Else
                 Get_Esp = Nothing
             End If

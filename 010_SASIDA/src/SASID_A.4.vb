@@ -1,6 +1,6 @@
 Imports MapViewerLibrary
 Imports DrawerLibrary
-Imports Calcula_Espectros
+Imports SASID_A.Calcula_Espectros
 Imports System.Windows.Forms.DataVisualization.Charting
 Imports System.ComponentModel
 
@@ -533,18 +533,18 @@ Partial Public Class SASID_A
             Call RetriveExportData(FactoresPropios, lat, lng, ExportData, ImageMapAndChart, mallaCode, dirSel)
             '
             Dim GraficaActual As Chart = Graf_1
-            ' Series 1 is exported for DeDiseño and series 2 for ElasticoSinModificar.
-            ' PeligroUniforme keeps index 0.
+            ' Series 0 is exported for DeDiseño, series 1 for ElasticoSinModificar and
+            ' series 2 for PeligroUniforme.
             Dim indexEsp As Integer = 0
             '
             Select Case FactoresPropios.TipoDeEspectro
                 '
-                Case Espectro.tipoEspectro.DeDiseño
-                    '
-                    indexEsp = 1
-                Case Espectro.tipoEspectro.ElasticoSinModificar
+                Case Espectro.tipoEspectro.PeligroUniforme
                     '
                     indexEsp = 2
+                Case Espectro.tipoEspectro.ElasticoSinModificar
+                    '
+                    indexEsp = 1
             End Select
             '
             With GraficaActual.Series(indexEsp)
@@ -606,7 +606,7 @@ Partial Public Class SASID_A
                                          FactoresPropios, ExportData, ImageMapAndChart, datosPuntos, True)
                         End If
                         '
-                    Case Export.exportFormat.TXT
+                    Case Export.exportFormat.TabTXT
                         '
                         If wasDirection Then '-+ Do not swap to ternary.
                             ExportFile.ToTXT("NTC-DS 2016", mallaCode, _
@@ -849,7 +849,7 @@ Partial Public Class SASID_A
             '
             ParaEsp.ForzarTs = True ' Mostrar los Ts incluso si no hay punto en el objeto Eje.
             '
-            ParaEsp.Vector = New Calcula_Espectros.EJE
+            ParaEsp.Vector = New EJE
             '
             With ParaEsp.Vector
                 .Min = 0 : .Max = StyleMng.Espectro.T_Max : .UnidadMayor = StyleMng.Espectro.T_delta

@@ -186,10 +186,10 @@ Partial Public Class SASID_A
     Private Sub Prepare_EspectMenu()
         GrafC = New GrafControl(Graf_1)
         With GrafC
-            With .Item(0)
+            With .Eje(0)
                 .Max = StyleMng.Grafica.Y_Max
             End With
-            With .Item(1)
+            With .Eje(1)
                 .Max = StyleMng.Grafica.X_Max
             End With
         End With

@@ -1,4 +1,4 @@
-Imports NTC16_MO_v1_Esp
+Imports SASID_A.NTC16_MO_v1_Esp
 Imports OperacionLibrary.OperationClass
 Imports System.ComponentModel
 Imports DrawerLibrary

@@ -142,7 +142,7 @@ Friend Module StyleMng
             Public Structure Fuente
                 Public Shared ReadOnly Property Tipo() As PDFObject.Properties.TextFont
                     Get
-                        Return PDFObject.Properties.TextFont.Times_roman_bold
+                        Return PDFObject.Properties.TextFont.Times_Bold
                     End Get
                 End Property
                 Public Shared ReadOnly Property FuenteTamaño() As Integer

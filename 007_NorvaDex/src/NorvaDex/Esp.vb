@@ -36,10 +36,9 @@ Public Class Esp
         ReDim MIncluir(NumEpocas - 1)
         IncluirMallas(Mallas)
 
-        ' CodeBase is a URI; after GetDirectoryName the "file:\" prefix is still there and is cut
-        ' off by its length.
-        directorio = IO.Path.GetDirectoryName(Reflection.Assembly.GetAssembly(GetType(ParametrosEspectro)).CodeBase) + "\System"
-        directorio = directorio.Substring(basen.Length)
+        ' CodeBase is a URI; its LocalPath is the file-system path (cutting "file:\" off leaves a
+        ' relative path under Mono).
+        directorio = IO.Path.GetDirectoryName(New Uri(Reflection.Assembly.GetAssembly(GetType(ParametrosEspectro)).CodeBase).LocalPath) + "\System"
 
         ' Carga Mallas
         ReDim ArrNames(NumEpocas)
@@ -54,9 +53,9 @@ Public Class Esp
         For i = 1 To NumEpocas
             Me.Mallas(i) = New Malla_EfectoSismo()
             descripciones = Me.Mallas(i).OpenRead(ArrNames(i))
-            ' Loading stops at the first grid that yields no descriptions; later slots stay
-            ' Nothing and the input spectrum is not read.
-            If (descripciones.Count <= 0) Then Return False
+            ' OpenRead returns its errors: loading stops at the first grid that has any; later
+            ' slots stay Nothing and the input spectrum is not read.
+            If (descripciones.Count > 0) Then Return False
         Next
 
         ' Periods come from grid 1 only, and every loop indexes all epochs with grid 1's period

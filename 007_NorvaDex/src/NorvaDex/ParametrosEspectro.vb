@@ -29,12 +29,10 @@ Public Class ParametrosEspectro
     Shared Sub New()
         Dim prefijo As String = "file:\"
         Dim ruta As String
-        ruta = Path.GetDirectoryName(Assembly.GetAssembly(GetType(ParametrosEspectro)).CodeBase)
+        ' CodeBase is a URI; its LocalPath is the file-system path (cutting "file:\" off leaves a
+        ' relative path under Mono).
+        ruta = Path.GetDirectoryName(New Uri(Assembly.GetAssembly(GetType(ParametrosEspectro)).CodeBase).LocalPath)
         ruta = ruta & "\" & "System\" & "CMaximo2050 Tr=250.grd"
-
-        ' CodeBase is a URI, so the directory path starts with "file:\"; those six characters are
-        ' cut to leave a file-system path.
-        ruta = ruta.Substring(prefijo.Length)
 
         MallaC = New ModGRN(TipoVariable.Desplazamiento)
         Dim Resultado As String = MallaC.ReadGRNFromFile(ruta, VersionesGRNSoportadas.GRN)
