@@ -65,6 +65,28 @@ Public Class GMapsTests
         Assert.Equal("Error, no se pudo generar la solicitud de búsqueda", r.ErrorMessage)
     End Sub
 
+    <Fact>
+    Public Sub FormListsSeveralResultsAndLoadsThePickedOne()
+        Using f As New SASID_A.SASID_A
+            f.Show()
+            Application.DoEvents()
+            Dim c = Function(name As String) f.Controls.Find(name, True)(0)
+            CType(c("CBox_SelOp"), ComboBox).SelectedIndex = 2
+            c("Txt_Calle").Text = "Insurgentes Sur"
+            c("Txt_Numero").Text = "9999"
+            c("Txt_Colonia").Text = "Ninguna"
+            c("Txt_CodigoPostal").Text = "00000"
+            CType(c("CB_Buscar"), Button).PerformClick()
+            Dim results = CType(c("CBox_Results"), ComboBox)
+            Assert.Equal(4, results.Items.Count)
+            results.SelectedIndex = 1
+            Dim site = CType(c("CDMX_MapV"), MapViewerLibrary.MapViewer).SelectedCoordinate
+            Assert.Equal(19.387, site.Latitud)
+            Assert.Equal(-99.176, site.Longitud)
+            f.Close()
+        End Using
+    End Sub
+
     <Theory>
     <InlineData("{""status"":""ZERO_RESULTS"",""results"":[]}", "La búsqueda no obtuvo resultados")>
     <InlineData("{""status"":""REQUEST_DENIED""}", "Se rechazó la solicitud de búsqueda")>

@@ -12,8 +12,9 @@ Public Class SelectablePictureBox
     Protected Overrides Sub OnMouseWheel(ByVal e As System.Windows.Forms.MouseEventArgs)
         MyBase.OnMouseWheel(e)
         If Me.Focused Then
-            ' Marked handled so the parent container does not also scroll.
-            CType(e, HandledMouseEventArgs).Handled = True
+            ' Marked handled so the parent container does not also scroll. Mono passes a plain
+            ' MouseEventArgs here, which has nothing to mark.
+            If TypeOf e Is HandledMouseEventArgs Then CType(e, HandledMouseEventArgs).Handled = True
         End If
 
     End Sub

@@ -40,6 +40,8 @@ Public Class LoadAssemblies
                 End If
 
 
+                ' Under Mono a "\" path loads "SASID A.exe" but not the libraries beside it.
+                res_path = res_path.Replace("\", System.IO.Path.DirectorySeparatorChar)
                 ' If the folder does not exist, folder stays Nothing and Load_Assemblies skips
                 ' loading.
                 If System.IO.Directory.Exists(res_path) Then

@@ -7,4 +7,12 @@ Partial Module SASID_A_p
             splash.BeginInvoke(New EventHandler(AddressOf splash.KillMe), New Object() {Nothing, EventArgs.Empty})
         End If
     End Sub
+
+    ' Main must not name Opener: Mono loads "SASID A" (Opener's field type) when it compiles the caller,
+    ' before LoadAssemblies can resolve it.
+    <Runtime.CompilerServices.MethodImpl(Runtime.CompilerServices.MethodImplOptions.NoInlining)>
+    Private Sub OpenLoaded()
+        splash.SetVersion(GetOpenerVersion())
+        Open()
+    End Sub
 End Module

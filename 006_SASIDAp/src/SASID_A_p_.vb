@@ -17,8 +17,7 @@ Partial Module SASID_A_p
         Dim Cargado As New LoadAssemblies
 
         If Cargado.Load("SASID") Then
-            splash.SetVersion(GetOpenerVersion())
-            Open()
+            OpenLoaded()
         Else
             ' The unblock hint appears only when this code's text occurs anywhere in LoadedError.
             If InStr(Cargado.LoadedError, "-2146233067") > 0 Then

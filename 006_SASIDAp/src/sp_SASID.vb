@@ -13,9 +13,9 @@ Public Class sp_SASID
     Private Delegate Sub Lb_Version_Visible_CB(ByVal value As Boolean)
     Private Sub Lb_Version_Visible(ByVal value As Boolean)
 
-        If Lb_Version.InvokeRequired Then
+        If Me.InvokeRequired Then ' the hidden label has no handle yet, so ask the form
             Dim d As New Lb_Version_Visible_CB(AddressOf Lb_Version_Visible)
-            Me.Lb_Version.Invoke(d, New Object() {value})
+            Me.Invoke(d, New Object() {value})
         Else
             Lb_Version.Visible = True
         End If

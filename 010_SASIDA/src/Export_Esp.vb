@@ -36,7 +36,8 @@ Public Class Export_Esp
                                      out_mapa,
                                      out_codigoMalla,
                                      out_dir)
-
+        ' The site data carry the main window's spectrum type; the file is of the type chosen here.
+        out_fs = New Export.FactoresSismicos(tipoEspectro, out_fs.ItemValue(0), out_fs.ItemValue(1), out_fs.ItemValue(2), out_fs.ItemValue(3))
 
         Dim out_matrizdata(,) As String = PreCalcula(tipoEspectro,
                                          forzarTs,
@@ -232,6 +233,8 @@ Public Class Export_Esp
                         Else
                             out_ok = False
                         End If
+                    Else
+                        _export.SetFileToSave(sFile)
                     End If
                 Else '¡ya se había confirmado el directorio!
                     _export.SetFileToSave(sFile)

@@ -408,6 +408,7 @@ Partial Public Class SASID_A
             '
             .TabStop = False
             '
+            .LeftText = Txt_Latitud.Text : .RightText = Txt_Longitud.Text
         End With
         '
         With Me.Flow_01

@@ -127,6 +127,8 @@ Partial Public Class SASID_A
         Dim nBitM As New Bitmap(PX_Full, PX_Max)
 
         Using grafImg As Graphics = Graphics.FromImage(nBitM)
+            ' Mono gives a new Bitmap 0 dpi (GDI+ gives the screen's); the PDF sizes the image by it.
+            nBitM.SetResolution(grafImg.DpiX, grafImg.DpiY)
 
             grafImg.InterpolationMode = Drawing2D.InterpolationMode.HighQualityBicubic
             grafImg.FillRectangle(Brushes.White, 0, 0, PX_Full, PX_Max)
@@ -620,9 +622,9 @@ Partial Public Class SASID_A
     Private Sub DataView_2_RowsAdded(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewRowsAddedEventArgs) Handles DataView_2.RowsAdded
         With DataView_2
             .SuspendLayout()
-            ' GetRowsHeight with None counts every row, so the grid grows to show all rows without
-            ' its own scrolling.
-            .Height = .Rows.GetRowsHeight(DataGridViewElementStates.None)
+            ' GetRowsHeight with Visible counts every row (Mono counts none with None), and the header
+            ' is added, so the grid grows to show all rows without its own scrolling.
+            .Height = .Rows.GetRowsHeight(DataGridViewElementStates.Visible) + .ColumnHeadersHeight
             .ResumeLayout()
         End With
     End Sub

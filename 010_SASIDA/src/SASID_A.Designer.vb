@@ -290,6 +290,7 @@ Partial Class SASID_A
         Me.FlowLayoutPanel1.Name = "FlowLayoutPanel1"
         Me.FlowLayoutPanel1.Size = New System.Drawing.Size(500, 176)
         Me.FlowLayoutPanel1.TabIndex = 0
+        Me.FlowLayoutPanel1.WrapContents = False
         '
         'Flow_EspOptions
         '
@@ -302,6 +303,7 @@ Partial Class SASID_A
         Me.Flow_EspOptions.Name = "Flow_EspOptions"
         Me.Flow_EspOptions.Size = New System.Drawing.Size(238, 170)
         Me.Flow_EspOptions.TabIndex = 0
+        Me.Flow_EspOptions.WrapContents = False
         '
         'TablePanel_4
         '
@@ -309,7 +311,7 @@ Partial Class SASID_A
         Me.TablePanel_4.ColumnCount = 2
         Me.TablePanel_4.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle())
         Me.TablePanel_4.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle())
-        Me.TablePanel_4.Controls.Add(Me.CBox_k1_4, 0, 3)
+        Me.TablePanel_4.Controls.Add(Me.CBox_k1_4, 1, 3)
         Me.TablePanel_4.Controls.Add(Me.CBox_Q_4, 1, 2)
         Me.TablePanel_4.Controls.Add(Me.CBox_Irreg_4, 1, 1)
         Me.TablePanel_4.Controls.Add(Me.CBox_Grupo_4, 1, 0)
