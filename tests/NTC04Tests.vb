@@ -18,8 +18,9 @@ Public Class NTC04Tests
         Throw New ArgumentException("T " & T)
     End Function
 
-    ' The shipped Mapa\NTC04-Zonas.txt: western hills are zone I, the old lake bed a zone III;
-    ' without polygons every site falls back to zone I.
+    ' The shipped Mapa\NTC04-Zonas.txt: western hills are zone I, the old lake bed a zone III, a
+    ' point on the cut between a ring's two halves (lat 19.38) still finds its zone (II); without
+    ' polygons every site falls back to zone I.
     <Fact>
     Public Sub FabricEspFindsZoneByCoordinates()
         Dim z As New NTC04("Mapa")

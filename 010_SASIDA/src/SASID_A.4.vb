@@ -327,7 +327,7 @@ Partial Public Class SASID_A
         '
         Dim DView As DataGridView = DirectCast(DirectCast(sender, ToolStripItem).Tag, DataGridView)
         '
-        If DView.GetCellCount(DataGridViewElementStates.Selected) > 0 Then
+        If DView.SelectedCells.Count > 0 Then ' (Mono's GetCellCount(Selected) misses the cells of selected rows)
             '
             Try
                 ' Add original selection object to Clipboard

@@ -32,7 +32,7 @@ Public Class sp_SASID_A
     Private Sub sp_SASID_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         ' Only Shift alone, held while the splash loads, turns Dev on; nothing sets it back to
         ' False.
-        If ModifierKeys = Keys.Shift Then
+        If ModifierKeys = Keys.Shift OrElse My.Application.ShiftHeld Then
             setDev = True
         End If
 
