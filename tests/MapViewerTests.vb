@@ -71,4 +71,21 @@ Public Class MapViewerTests
             Assert.True(m.ShowIsoLineas)
         End Using
     End Sub
+
+    ' After a resize (as the comparison mode makes), the point under the mouse is the axes' value
+    ' at that pixel of the picture.
+    <Fact>
+    Public Sub AxesFollowThePictureAfterAResize()
+        Using f As New Form
+            Dim m = NewMap(f)
+            m.Size = New Size(504, 333)
+            Application.DoEvents()
+            Dim pic = m.Controls.OfType(Of SelectablePictureBox).Single
+            Dim area = m.Controls.OfType(Of System.Windows.Forms.DataVisualization.Charting.Chart).Single.ChartAreas(0)
+            Dim p As New Point(pic.Width \ 3, pic.Height \ 3)
+            GetType(Control).GetMethod("OnMouseMove", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(pic, {New MouseEventArgs(MouseButtons.None, 0, p.X, p.Y, 0)})
+            Assert.Equal(area.AxisX.Minimum + p.X / pic.Width * (area.AxisX.Maximum - area.AxisX.Minimum), m.HooverCoord.Longitud, 6)
+            Assert.Equal(area.AxisY.Maximum - p.Y / pic.Height * (area.AxisY.Maximum - area.AxisY.Minimum), m.HooverCoord.Latitud, 6)
+        End Using
+    End Sub
 End Class

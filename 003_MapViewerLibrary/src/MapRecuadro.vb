@@ -134,6 +134,7 @@ Public Class MapRecuadro
                     .InferiorDerecha = New Coordenada(.InferiorDerecha.Latitud, 0)
                 End If
             End With
+            OnRecuadroSizeChanged(Nothing)
         End Set
     End Property
     ''' <summary>
