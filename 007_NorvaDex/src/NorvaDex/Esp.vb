@@ -20,13 +20,11 @@ Public Class Esp
 
         'Encuentra Directorio base
         Dim i As Integer
-        Dim basen As String
         Dim directorio As String
         Dim ArrNames() As String
         '*************************************************
         'Rutina de dimensionamiento dinamico de mallas
         '*************************************************
-        basen = "file:\"
         NumEpocas = 6
 
         ReDim Me.Mallas(NumEpocas)

@@ -27,7 +27,6 @@ Public Class ParametrosEspectro
     ''' used for the rest of the run.
     ''' </summary>
     Shared Sub New()
-        Dim prefijo As String = "file:\"
         Dim ruta As String
         ' CodeBase is a URI; its LocalPath is the file-system path (cutting "file:\" off leaves a
         ' relative path under Mono).
