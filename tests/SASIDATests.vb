@@ -126,7 +126,7 @@ Public Class SASIDATests
     End Sub
 
     ' "Mostrar datos": the table holds the chosen spectrum's points; EPU adds series 2 to the chart
-    ' and the chooser; "Copiar" puts the selected row on the clipboard.
+    ' and the chooser; "Copiar" puts the selected rows on the clipboard.
     <Fact>
     Public Sub ShowDataEachSpectrumEpuAndCopy()
         Using f = Abre()
@@ -142,11 +142,17 @@ Public Class SASIDATests
                 Assert.Equal(s.Points.Count, f.DataView_3.Rows.Count)
                 Assert.Equal(String.Format(StyleMng.Number.DataFormat, Math.Round(s.Points(3).YValues(0), StyleMng.Number.DataRound)), f.DataView_3.Item(1, 3).Value)
             Next
-            f.DataView_3.ClearSelection()
-            f.DataView_3.Rows(3).Selected = True
-            Clipboard.Clear()
-            f.GetType().GetMethod("DataGView_MenuChoice", NI).Invoke(f, {New ToolStripMenuItem With {.Tag = f.DataView_3}, EventArgs.Empty})
-            Assert.Contains(CStr(f.DataView_3.Item(1, 3).Value), Clipboard.GetText())
+            ' "Copiar" after a right press on row 3 (the grid's own mouse path) copies the rows selected before it, or nothing.
+            Dim rect = f.DataView_3.GetCellDisplayRectangle(0, 3, False)
+            For Each filas In {New Integer() {2, 3, 4}, New Integer() {}}
+                f.DataView_3.ClearSelection()
+                For Each r In filas : f.DataView_3.Rows(r).Selected = True : Next
+                GetType(DataGridView).GetMethod("OnMouseDown", NI).Invoke(f.DataView_3, {New MouseEventArgs(MouseButtons.Right, 1, rect.X + 5, rect.Y + 5, 0)})
+                Application.DoEvents()
+                Clipboard.Clear()
+                f.GetType().GetMethod("DataGView_MenuChoice", NI).Invoke(f, {New ToolStripMenuItem With {.Tag = f.DataView_3}, EventArgs.Empty})
+                Assert.Equal(filas.Select(Function(r) f.DataView_3.Item(0, r).Value & vbTab & f.DataView_3.Item(1, r).Value), Clipboard.GetText().Split({vbCr, vbLf}, StringSplitOptions.RemoveEmptyEntries))
+            Next
             f.Close()
         End Using
     End Sub

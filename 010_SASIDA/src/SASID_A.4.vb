@@ -340,12 +340,19 @@ Partial Public Class SASID_A
     End Sub
     ''' <summary>
     ''' Builds a fresh one-item menu on every call. The Tag carries the grid, so one handler serves
-    ''' any DataGridView.
+    ''' any DataGridView. Mono's grid moves the selection to the clicked row after MouseDown, so
+    ''' the selection of that moment is put back and "Copiar" copies what the user had selected.
     ''' </summary>
     Private Sub DataGView_Right_ContextMenu(DView As DataGridView, Here As Point)
         '
         Dim TmpContextMenu As New ContextMenuStrip
         Dim TmpConxtxMenuItms(0) As ToolStripItem
+        Dim Seleccion As DataGridViewCell() = DView.SelectedCells.Cast(Of DataGridViewCell)().ToArray()
+        '
+        Me.BeginInvoke(Sub()
+                           DView.ClearSelection()
+                           For Each Celda As DataGridViewCell In Seleccion : Celda.Selected = True : Next
+                       End Sub)
         '
         With TmpContextMenu.Items
             '
