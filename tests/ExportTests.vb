@@ -79,12 +79,6 @@ Public Class ExportTests
         Assert.False(ex.CheckDataArray(tres))
     End Sub
 
-    Private Shared Function Motor() As NorvaDex.Esp
-        Dim nv As New NorvaDex.Esp
-        Assert.True(nv.CargaForma(New Boolean() {True, True, True, True, True, True}))
-        Return nv
-    End Function
-
     Private Shared Function Sitio(ByRef p As Calcula_Espectros.NTC16v1_Prop, full As Boolean) As Boolean
         p.Grupo = NTC16_MO_v1_Esp.Grupo.B : p.Q = 2 : p.FRegular = NTC16_MO_v1_Esp.Regularidad.Regular
         p.R = True : p.k1 = 1 : p.PLatitud = 19.4 : p.PLongitud = -99.08
@@ -109,7 +103,7 @@ Public Class ExportTests
     ' hazard = EPUItem (Q = 2, so design and elastic differ).
     <Fact>
     Public Sub CalculaToStringGivesThePointsOfTheChosenType()
-        Dim nv = Motor(), p As Calcula_Espectros.NTC16v1_Prop, ed = Eje(4, 0.5)
+        Dim nv = EngineTests.Motor(), p As Calcula_Espectros.NTC16v1_Prop, ed = Eje(4, 0.5)
         Sitio(p, True)
         Dim n As New NTC16_MO_v1_Esp(nv, p.IncluirMalla, p.PLongitud, p.PLatitud, ed.Vector, p.Grupo, p.Q, p.FRegular, p.R, p.k1, True)
         Dim c As New Calcula_Espectros
@@ -132,7 +126,7 @@ Public Class ExportTests
     <Fact>
     Public Sub MasOpcionesWritesChosenSpectrumToTypedFile()
         Dim b = Base(), cerrados As New List(Of String)
-        Using frm As New Export_Esp(AddressOf Datos, Motor(), AddressOf Sitio), t As New Timer With {.Interval = 300}
+        Using frm As New Export_Esp(AddressOf Datos, EngineTests.Motor(), AddressOf Sitio), t As New Timer With {.Interval = 300}
             AddHandler t.Tick, Sub()
                                    For Each f In Application.OpenForms.Cast(Of Form)().Where(Function(x) x IsNot frm).ToList()
                                        cerrados.Add(f.GetType().Name) : f.Close()
@@ -152,7 +146,7 @@ Public Class ExportTests
         Assert.Equal("$" & vbTab & "Espectro elástico sin modificar para las coordenadas indicadas.", txt(1))
         Dim p As Calcula_Espectros.NTC16v1_Prop : Sitio(p, True)
         Dim ed = Eje(3, 0.5) : ed.ForzarTs = False
-        Dim esperado = Filas(New Calcula_Espectros().CalculaToString(Espectro.tipoEspectro.ElasticoSinModificar, Motor(), ed, p))
+        Dim esperado = Filas(New Calcula_Espectros().CalculaToString(Espectro.tipoEspectro.ElasticoSinModificar, EngineTests.Motor(), ed, p))
         Assert.Equal(esperado.Select(Function(l) l.Replace(" ", vbTab)), txt.Skip(txt.Length - esperado.Length))
         Assert.Equal(7, esperado.Length)
     End Sub

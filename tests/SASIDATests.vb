@@ -221,12 +221,6 @@ Public Class SASIDATests
         e.Max = 5 : Assert.Equal(10, e.Max)
     End Sub
 
-    Private Shared Function Motor() As NorvaDex.Esp
-        Dim esp As New NorvaDex.Esp
-        Assert.True(esp.CargaForma(New Boolean() {True, True, True, True, True, True}))
-        Return esp
-    End Function
-
     Private Shared Function Vector() As EJE
         Return New EJE With {.Max = 5, .UnidadMayor = 0.1, .Min = 0}
     End Function
@@ -234,7 +228,7 @@ Public Class SASIDATests
     ' CalculaLomas: the Ts map clamped to 0.5 .. 0.7 (hills below, lake bed above both reached).
     <Fact>
     Public Sub CalculaLomasClamps()
-        Dim esp = Motor(), c As New Calcula_Espectros, todas = {True, True, True, True, True, True}
+        Dim esp = EngineTests.Motor(), c As New Calcula_Espectros, todas = {True, True, True, True, True, True}
         Dim ts = c.CalculaVariacion(esp, todas, NTC16_MO_v1_Esp.Parametro.Ts)
         Dim l = c.CalculaLomas(esp, todas)
         Assert.True(ts.Cast(Of Double).Min() < 0.5 AndAlso ts.Cast(Of Double).Max() > 0.7)
@@ -248,7 +242,7 @@ Public Class SASIDATests
     ' The 2016 spectrum at an east-centre site and a western one (engine and 010 together).
     <Fact>
     Public Sub Ntc16SpectrumAtTwoSites()
-        Dim esp = Motor(), todas = {True, True, True, True, True, True}
+        Dim esp = EngineTests.Motor(), todas = {True, True, True, True, True, True}
         Dim e As New NTC16_MO_v1_Esp(esp, todas, -99.05, 19.38, Vector(), k1_of_R:=1)
         Assert.True(e.Ts > 0.5 AndAlso e.a0 > 0 AndAlso e.c > e.a0 AndAlso e.Ta < e.Tb AndAlso e.k > 0)
         For Each elastico In {True, False}
@@ -269,7 +263,7 @@ Public Class SASIDATests
         Dim p As New Calcula_Espectros.NTC16v1_Prop With {.Q = 2, .k1 = 1, .PLongitud = -99.05, .PLatitud = 19.38, .IncluirMalla = {True, True, True, True, True, True}}
         Dim ed As New Calcula_Espectros.ED_Prop With {.ForzarTs = True, .Vector = Vector()}
         Dim ey As New Calcula_Espectros.Eje_Prop With {.X_MaxIsAuto = True, .Y_MaxIsAuto = True, .Y_StepIsFijo = True}
-        Dim esp = Motor()
+        Dim esp = EngineTests.Motor()
         Call New Calcula_Espectros().Calcular(esp, ed, p, ey, New GrafControl(ch), dv)
         Assert.Equal(9, dv.Rows.Count)
         Assert.Equal({"Latitud", "19.380000"}, {dv.Item(0, 0).Value, dv.Item(1, 0).Value})
