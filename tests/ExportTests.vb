@@ -62,6 +62,12 @@ Public Class ExportTests
         For Each s In {"(Espectro de dise\361o) Tj", "(19.40) Tj", "(Hiperestaticidad) Tj", "(Ts) Tj", "(0.243) Tj", "/Subtype /Image"}
             Assert.Contains(s, pdf)
         Next
+        ' A table too tall even for four blocks (T to 20 s by 0.05 s) still goes in, in four blocks.
+        Dim largo(400, 1) As String
+        For i = 0 To 400 : largo(i, 0) = (i / 20).ToString("0.000", Globalization.CultureInfo.InvariantCulture) : largo(i, 1) = "0.100" : Next
+        ex.SetFileToSave(b & "L")
+        Assert.True(ex.ToPDF("E", "m1", "19.40", "-99.08", Factores(Espectro.tipoEspectro.DeDiseño), ps, img, largo, False))
+        Assert.Contains("(20.000) Tj", Text.Encoding.GetEncoding(28591).GetString(File.ReadAllBytes(b & "L.pdf")))
     End Sub
 
     <Fact>
@@ -149,5 +155,14 @@ Public Class ExportTests
         Dim esperado = Filas(New Calcula_Espectros().CalculaToString(Espectro.tipoEspectro.ElasticoSinModificar, EngineTests.Motor(), ed, p))
         Assert.Equal(esperado.Select(Function(l) l.Replace(" ", vbTab)), txt.Skip(txt.Length - esperado.Length))
         Assert.Equal(7, esperado.Length)
+        ' Site data that do not come: no file, and the dialog stays open.
+        Using frm As New Export_Esp(Function(ByRef fs As Export.FactoresSismicos, ByRef lat As String, ByRef lon As String, ByRef ps As Export.ParamSismicos,
+                                             ByRef img As Drawing.Bitmap, ByRef malla As String, ByRef dir As String) False, EngineTests.Motor(), AddressOf Sitio)
+            frm.Show() : Application.DoEvents()
+            frm.Txt_FileName.Text = b & "F"
+            frm.CB_Aceptar.PerformClick()
+            Assert.True(frm.Visible)
+        End Using
+        Assert.Empty(Directory.GetFiles(Path.GetTempPath(), Path.GetFileName(b) & "F*"))
     End Sub
 End Class

@@ -64,6 +64,11 @@ Public Class NTC04Tests
         Assert.Equal(1.2 * 0.64 * p / (1 + Math.Sqrt(p / 0.35)), A(q2, 3), 6)
         ' The floor amin holds far out with a large Q.
         Assert.Equal(0.05, A(New NTC04ApA_Esp(2, Eje(), NTC04ApA_Esp.Grupo.B, 4).Get_Esp(), 6), 6)
+        ' Forced corners up to T 2.5: Ta 1.175 is inserted, then Tb 2.4 between the last two periods.
+        Dim e = Eje() : e.Max = 2.5
+        Dim f = New NTC04ApA_Esp(2, e, ForzarTC:=True).Get_Esp()
+        Assert.Equal(1.2, A(f, 1.175), 6)
+        Assert.Equal(1.2, A(f, 2.4), 6)
     End Sub
 
     Private Shared Function Grafica(series As Integer) As Chart

@@ -289,7 +289,7 @@ Public Class SASIDATests
         Assert.Equal(0.2 / ((1 + Math.Sqrt(1 / 1.2) * 0.25) * 0.8 * (1.75 + 0.25)), E(0.125, 2, 1, 0.8, False), 9)
     End Sub
 
-    ' Op_File: folder/file split at the last separator; names checked against invalid characters.
+    ' Op_File: folder/file split at the last separator (a folder path has no file); names checked against invalid characters.
     <Fact>
     Public Sub OpFileNameChecks()
         Dim d As String = Nothing, n As String = Nothing
@@ -297,6 +297,8 @@ Public Class SASIDATests
         Assert.Equal({"C:\a\", "b.txt"}, {d, n})
         Assert.True(Op_File.SplitFolderAndFile("/tmp/x/e.csv", d, n))
         Assert.Equal({"/tmp/x/", "e.csv"}, {d, n})
+        Assert.True(Op_File.SplitFolderAndFile("/tmp/x/", d, n))
+        Assert.Equal({"/tmp/x/", ""}, {d, n})
         Assert.False(Op_File.SplitFolderAndFile("solo.txt", d, n))
         Assert.Null(d)
         Assert.Equal(-1, Op_File.ValidFileName("espectro.txt"))

@@ -64,6 +64,8 @@ Public Class Export
                         MData(i, 1) = maximo
                         ' dataRows follows the shorter array so the loop bound stays correct.
                         dataRows -= 1
+                        ' The merged row is compared again with the one after it.
+                        i -= 1
                     End If
                 Catch ex As Exception
                     Select Case ex.HResult
@@ -760,7 +762,8 @@ Public Class Export
                         Next
                         ' A table that is too tall is dropped and rebuilt from scratch with one
                         ' more block, because the rows and columns already added are not removed.
-                        If .Columns(0).Height > doc.CurrentPageBoundaryHeight Then
+                        ' The four-block layout of the last try is kept even when it is too tall.
+                        If .Columns(0).Height > doc.CurrentPageBoundaryHeight AndAlso intento < 3 Then
                             Blocks += 1
                             tbl = Nothing
                         Else

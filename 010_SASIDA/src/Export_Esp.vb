@@ -20,7 +20,7 @@ Public Class Export_Esp
                               T_max As Double, _
                               T_delta As Double) As Boolean
 
-        Dim BdExport As Boolean = True
+        Dim BdExport As Boolean = False
         Dim out_Lat As String = Nothing
         Dim out_Long As String = Nothing
         Dim out_fs As Export.FactoresSismicos = Nothing
@@ -29,13 +29,13 @@ Public Class Export_Esp
         Dim out_codigoMalla As String = Nothing
         Dim out_dir As String = Nothing
         ' Fills the site data through the ByRef arguments before the spectrum is computed.
-        _rdataF.Invoke(out_fs,
+        If Not _rdataF.Invoke(out_fs,
                                      out_Lat,
                                      out_Long,
                                      out_sitio,
                                      out_mapa,
                                      out_codigoMalla,
-                                     out_dir)
+                                     out_dir) Then Return False
         ' The site data carry the main window's spectrum type; the file is of the type chosen here.
         out_fs = New Export.FactoresSismicos(tipoEspectro, out_fs.ItemValue(0), out_fs.ItemValue(1), out_fs.ItemValue(2), out_fs.ItemValue(3))
 

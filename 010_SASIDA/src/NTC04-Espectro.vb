@@ -219,6 +219,8 @@ Partial Public Class NTC04
                                 ' maximum is checked for the inserted point too.
                                 If PeriC(1) > MyEsp.ValorMax Then MyEsp.ValorMax = PeriC(1)
                                 OperacionLibrary.Operacion.PutInMatrix(PeriC, Esp, i)
+                                ' The matrix has one more column now, so the Tb search reaches the last one.
+                                tamN += 1
                                 cont = i
                                 Exit For
                         End Select

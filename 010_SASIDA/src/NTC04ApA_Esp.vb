@@ -292,6 +292,8 @@ Public Class NTC04ApA_Esp
                         FSC(1) = Calcular_Aceleracion(TLimite, Q)
                         If FSC(1) > MyEsp.ValorMax Then MyEsp.ValorMax = FSC(1)
                         OperacionLibrary.Operacion.PutInMatrix(FSC, Espectro, indexT)
+                        ' The matrix has one more column now, so the Tb search reaches the last one.
+                        i += 1
                         k = indexT
                         Exit For
                     End If

@@ -119,20 +119,19 @@ Public Class NTC16_MO_v1_Esp
     End Function
 
     ''' <summary>
-    ''' Latitude is the outer loop. Each R goes to i·(n + 1) + j, where n is UBound(InLatitud). Both
-    ''' loops use n, so Inlongitud needs at least as many entries. The result always has 10001
-    ''' entries: more than 100 points per array overflow it, and unused entries stay 0.
+    ''' Latitude is the outer loop. Each R goes to i·(m + 1) + j, where m is UBound(Inlongitud). The
+    ''' result holds one entry per point.
     ''' </summary>
     Function PruebaGetMultiParam(ByVal Inlongitud() As Double, ByVal InLatitud() As Double) As Double()
         Dim ArrUp As Integer = UBound(InLatitud)
-        Dim Result(10000) As Double
+        Dim Result((ArrUp + 1) * (UBound(Inlongitud) + 1) - 1) As Double
         Dim Param As NorvaDex.ParametrosEspectro
         Dim Temp As Double
         Dim dummy(,) As Double = Nothing
         Dim CurrentIndex As Integer = 0
 
         For i As Integer = 0 To ArrUp
-            For j As Integer = 0 To ArrUp
+            For j As Integer = 0 To UBound(Inlongitud)
                 Param = MotorEsp.SeleccionParam_2016v1(Inlongitud(j), InLatitud(i), 1, 1, 1, Temp, dummy, False)
                 Result(CurrentIndex) = Param.R
                 CurrentIndex += 1
@@ -477,6 +476,8 @@ Public Class NTC16_MO_v1_Esp
                             If FSC(1) > MyEsp.ValorMax Then MyEsp.ValorMax = FSC(1)
                         End If
                         OperacionLibrary.Operacion.PutInMatrix(FSC, Espectro, indexT)
+                        ' The matrix has one more column now, so the Tb search reaches the last one.
+                        i += 1
                         k = indexT
                         Exit For
                     End If

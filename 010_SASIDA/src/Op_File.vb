@@ -2,8 +2,8 @@ Friend Module Op_File
 
     ''' <summary>
     ''' Splits at the last separator, either \ or /. For "C:\a\b.txt" the folder is "C:\a\" and the
-    ''' file is "b.txt". Returns False, with both outputs Nothing, for empty input or input with no
-    ''' separator.
+    ''' file is "b.txt"; for "C:\a\" the file is empty. Returns False, with both outputs Nothing, for
+    ''' empty input or input with no separator.
     ''' </summary>
     Public Function SplitFolderAndFile(ByVal fullName As String, ByRef out_folder As String, ByRef out_file As String) As Boolean
         Dim OK As Boolean = True
@@ -13,10 +13,10 @@ Friend Module Op_File
         ' Nothing compares equal to vbNullString, so both Nothing and "" return False.
         OK = (fullName <> vbNullString)
         If OK Then
-            Dim X() As String = fullName.Split({"\"c, "/"c}, StringSplitOptions.RemoveEmptyEntries)
-            OK = (X.Length > 1)
+            Dim X As Integer = fullName.LastIndexOfAny({"\"c, "/"c})
+            OK = (X >= 0)
             If OK Then
-                out_file = X(UBound(X))
+                out_file = fullName.Substring(X + 1)
             End If
         End If
 

@@ -395,6 +395,7 @@ Partial Public Class SASID_A
                 ' Width is the measured width of "Coordenada", the longest item, plus 25%; a
                 ' measured 80 px gives 100 px.
                 Me.CBox_SelOp.Width = (MaxSize.Width * 1.25)
+                .Dispose()
                 '
             End With
             '

@@ -117,6 +117,8 @@ Partial Public Class SASID_A
             space_PX = Math.Round(space_cm * image02.HorizontalResolution / 2.54F)
             PX_2 = PY_01 * PX_2 \ PY_02
             PY_02 = PY_01
+        Else
+            space_PX = Math.Round(space_cm * image01.HorizontalResolution / 2.54F)
         End If
 
         PX_Full = PX_1 + PX_2 + space_PX
@@ -252,6 +254,7 @@ Partial Public Class SASID_A
                     maxLineWidth = lineWidth
                 End If
             Next
+            g.Dispose()
             .DropDownWidth = maxLineWidth
         End With
     End Sub

@@ -179,6 +179,7 @@ Partial Public Class SASID_A
         If CDMX_MapV.SelectedCoordinate.Defined Then
             Dim Esp_Frm As New Export_Esp(AddressOf RetriveExportData, Me.NorvaDex, AddressOf Fill_Spectrum_Properties)
             Esp_Frm.ShowDialog()
+            Esp_Frm.Dispose()
         Else
             MessageBox.Show("Primero debe de seleccionar una coordenada o dirección.", Mensaje.MsgTitle, MessageBoxButtons.OK)
         End If
@@ -279,6 +280,7 @@ Partial Public Class SASID_A
     Private Sub Tsm_05_About_Click(sender As Object, e As EventArgs) Handles Tsm_05_About.Click
         Dim _about As New About
         _about.ShowDialog()
+        _about.Dispose()
     End Sub
 
     Private Delegate Function CBox_Grupo_4_ReadSelectedIndex_CallBack() As Integer
@@ -287,13 +289,13 @@ Partial Public Class SASID_A
     Private Delegate Function CBox_k1_4_ReadSelectedItem_CallBack() As String
     ''' <summary>
     ''' DoWork runs on a thread-pool thread, not the UI thread. An exception from Grafica_ED is
-    ''' caught here and ends the work without reaching RunWorkerCompleted.
+    ''' caught here, ends the work and is shown to the user.
     ''' </summary>
     Private Sub BkWk_DoWork(sender As Object, e As DoWorkEventArgs) Handles BkWk.DoWork
         Try
             Grafica_ED()
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message, Mensaje.MsgTitle())
         End Try
     End Sub
 
