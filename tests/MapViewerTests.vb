@@ -55,6 +55,52 @@ Public Class MapViewerTests
         IO.Directory.Delete(dir, True)
     End Sub
 
+    ' Points south of the equator and east of Greenwich: the corners come from the points, not from zero.
+    <Fact>
+    Public Sub AreaCornersComeFromThePointsAnywhere()
+        Dim dir = IO.Path.Combine(IO.Path.GetTempPath(), "sasid-area-" & Guid.NewGuid().ToString("N"))
+        IO.Directory.CreateDirectory(dir)
+        IO.File.WriteAllText(IO.Path.Combine(dir, "sur.txt"), "Sur" & vbTab & "9" & vbTab & "3" & vbLf & "Longitud" & vbTab & "Latitud" & vbLf &
+                             "151.2" & vbTab & "-33.9" & vbLf & "151.4" & vbTab & "-33.9" & vbLf & "151.3" & vbTab & "-33.7" & vbLf)
+        Dim a As New Area("sur.txt")
+        a.ResourceFolder = dir
+        Assert.True(a.AllGood)
+        Assert.Equal(New Coordenada(-33.7, 151.2), a.SupIzq)
+        Assert.Equal(New Coordenada(-33.9, 151.4), a.InfDer)
+        IO.Directory.Delete(dir, True)
+    End Sub
+
+    ' The lower-right corner takes the latitude given, the longitude follows the pixel aspect
+    ' (800x400: a latitude span of 10 gives 20), and the change is raised.
+    <Fact>
+    Public Sub MapBoxStoresTheLowerRightCorner()
+        Dim r As New MapRecuadro
+        r.Tamaño = New Size(800, 400)
+        r.SuperiorIzquierda = New Coordenada(10, 0)
+        Dim changed = 0
+        AddHandler r.RecuadroSizeChanged, Sub() changed += 1
+        r.InferiorDerecha = New Coordenada(0, 5)
+        Assert.Equal(New Coordenada(0, 20), r.InferiorDerecha)
+        Assert.Equal(New Coordenada(10, 0), r.SuperiorIzquierda)
+        Assert.Equal(1, changed)
+    End Sub
+
+    ' With no map data there is no picture yet: a drag must not throw.
+    <Fact>
+    Public Sub DragBeforeAnyMapIsDrawn()
+        Using f As New Form
+            Dim m As New MapViewer
+            f.Controls.Add(m)
+            f.Show()
+            Dim pic = m.Controls.OfType(Of SelectablePictureBox).Single
+            Assert.Null(pic.Image)
+            Dim raise = Sub(name As String, b As MouseButtons, x As Integer) GetType(Control).GetMethod(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(pic, {New MouseEventArgs(b, 1, x, 20, 0)})
+            raise("OnMouseDown", MouseButtons.Left, 20)
+            raise("OnMouseMove", MouseButtons.Left, 40)
+            raise("OnMouseUp", MouseButtons.Left, 40)
+        End Using
+    End Sub
+
     <Fact>
     Public Sub SetIsoLineasTakesTheRangeOfTheMatrix()
         Using f As New Form

@@ -163,17 +163,16 @@ Public Class Area
                             Datos(1, i) = CDbl(filas(1))
                             OK += 1
                             ' SupIzq keeps the largest latitude and smallest longitude, InfDer the
-                            ' smallest latitude and largest longitude. A zero in InfDer counts as
-                            ' not yet set.
-                            If _maxSupIzq.Latitud < Datos(1, i) Then
+                            ' smallest latitude and largest longitude. The first point sets all four.
+                            If i = 0 OrElse _maxSupIzq.Latitud < Datos(1, i) Then
                                 _maxSupIzq.Latitud = Datos(1, i)
-                                If _minInfDer.Latitud = 0 Then _minInfDer.Latitud = Datos(1, i)
+                                If i = 0 Then _minInfDer.Latitud = Datos(1, i)
                             Else
                                 If _minInfDer.Latitud > Datos(1, i) Then _minInfDer.Latitud = Datos(1, i)
                             End If
-                            If _maxSupIzq.Longitud > Datos(0, i) Then
+                            If i = 0 OrElse _maxSupIzq.Longitud > Datos(0, i) Then
                                 _maxSupIzq.Longitud = Datos(0, i)
-                                If _minInfDer.Longitud = 0 Then _minInfDer.Longitud = Datos(0, i)
+                                If i = 0 Then _minInfDer.Longitud = Datos(0, i)
                             Else
                                 If _minInfDer.Longitud < Datos(0, i) Then _minInfDer.Longitud = Datos(0, i)
                             End If
@@ -204,7 +203,7 @@ Public Class Area
         ' Without a loaded area, any earlier image is left in place.
         If Not AllGood Then Return
 
-        _MapaImage = Nothing
+        RealiseMemory()
         Dim FactorCoordenadaPuntos As Coordenada = FactorCordenadaPixel.Invoke()
         Dim punto1, P As Point
 
@@ -238,17 +237,21 @@ Public Class Area
                 _MapaImage = New Bitmap(withSize.Width, withSize.Height)
                 ' The fill is painted before the outline, so the outline stays visible on selected
                 ' areas.
-                If _isSelected Then Drawer.PaintPolygon(_MapaImage, listPoints, New SolidBrush(Me.BackColor))
+                If _isSelected Then
+                    Using Brocha As New SolidBrush(Me.BackColor)
+                        Drawer.PaintPolygon(_MapaImage, listPoints, Brocha)
+                    End Using
+                End If
                 Drawer.DrawMatrix(_MapaImage, listPoints, True, True, Pens.Black)
             Catch ex As Exception
                 ' Any drawing failure leaves no image rather than a partial one.
-                _MapaImage = Nothing
+                RealiseMemory()
             End Try
         End If
     End Sub
 
     Public Sub RealiseMemory()
-        If _MapaImage IsNot Nothing Then _MapaImage = Nothing
+        If _MapaImage IsNot Nothing Then _MapaImage.Dispose() : _MapaImage = Nothing
     End Sub
 
     <System.ComponentModel.Browsable(False), DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)>

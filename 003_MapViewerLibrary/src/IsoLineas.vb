@@ -107,7 +107,7 @@ Public Class IsoLineas
     ''' </summary>
     Public Sub Load_Image(FactorCordenadaPixel As FactorCordenada_A_Pixel, CoordenadaToPixel As Coordenada_A_Pixel, withSize As Size, CeroSupIzq As Coordenada)
         If AllGood Then
-            _MapaImage = Nothing
+            RealaseMemory()
             _drawAtSupIzq = Nothing
             Dim factor As Coordenada = FactorCordenadaPixel()
 
@@ -270,7 +270,7 @@ Public Class IsoLineas
                         _MapaImage.UnlockBits(bmData)
                     End If
 
-                    _MapaImage = Nothing
+                    RealaseMemory()
                 End Try
 
             End With
@@ -348,6 +348,7 @@ Public Class IsoLineas
 
     Public Sub RealaseMemory()
         If _MapaImage IsNot Nothing Then
+            _MapaImage.Dispose()
             _MapaImage = Nothing
         End If
     End Sub

@@ -105,7 +105,7 @@ Public Class MapRecuadro
             ' Takes the latitude; the longitude follows the pixel aspect ratio, as in CenterToCords.
             _esqInfDer.Latitud = value.Latitud
             _esqInfDer.Longitud = _tamaño.Width / _tamaño.Height * (_esqSupIzq.Latitud - value.Latitud) + _esqSupIzq.Longitud
-
+            OnRecuadroSizeChanged(Nothing)
         End Set
     End Property
     Dim _tamaño As Size

@@ -104,9 +104,10 @@ Public Class MapViewer
 
                                 MapPicture.Location = New Point(cux, cuy)
                                 MapPicture.Size = New Size(ancho, alto)
-                                ' Kept as the fallback location for the next time the chart layout
-                                ' is not ready.
+                                ' Kept as the fallback location and size for the next time the
+                                ' chart layout is not ready.
                                 MapL = MapPicture.Location
+                                MapSize = MapPicture.Size
                             Else
                                 'El 0, 0 no me agrada
                                 'Entonces respeto la posicion inicial del MapPicture
@@ -334,11 +335,11 @@ Public Class MapViewer
             If value Then
                 ' Snapshot of the current map, redrawn at an offset while dragging so the map
                 ' images are not reloaded on every mouse move.
-                _holdPict = New Bitmap(MapPicture.Image)
+                If MapPicture.Image IsNot Nothing Then _holdPict = New Bitmap(MapPicture.Image)
                 Me.Cursor = Cursors.Hand
             Else
                 Me.Cursor = Cursors.Default
-                _holdPict = Nothing
+                If _holdPict IsNot Nothing Then _holdPict.Dispose() : _holdPict = Nothing
                 LoadState()
                 PositionChange()
             End If
@@ -949,7 +950,7 @@ Public Class MapViewer
         If MoveMap Then
             Move.Latitud = refCoord.Latitud - _hooverCord.Latitud
             Move.Longitud = refCoord.Longitud - _hooverCord.Longitud
-            DrawImageOnPictureBox(MapPicture, _holdPict, New Point(e.X - refPoint.X, e.Y - refPoint.Y), False, True)
+            If _holdPict IsNot Nothing Then DrawImageOnPictureBox(MapPicture, _holdPict, New Point(e.X - refPoint.X, e.Y - refPoint.Y), False, True)
             RecuadroMapa.MoveSuperiorIzquierda(Move)
         End If
         OnCoordinateMove(Nothing)
