@@ -362,7 +362,7 @@ Public Module Drawer
 
         ImageInPBox(PBox, Translucido)
 
-        If Brocha Is Nothing Then Brocha = New SolidBrush(Color.Black)
+        If Brocha Is Nothing Then Brocha = Brushes.Black
 
         Using G As Graphics = Graphics.FromImage(PBox.Image)
             G.FillPolygon(Brocha, MP)
@@ -370,7 +370,7 @@ Public Module Drawer
     End Sub
 
     Public Sub PaintPolygon(ByRef InCanvas As Bitmap, MP() As Point, Optional Brocha As SolidBrush = Nothing)
-        If Brocha Is Nothing Then Brocha = New SolidBrush(Color.Black)
+        If Brocha Is Nothing Then Brocha = Brushes.Black
         If Not InCanvas Is Nothing Then
             Using G As Graphics = Graphics.FromImage(InCanvas)
                 G.FillPolygon(Brocha, MP)
@@ -529,8 +529,8 @@ Public Module Drawer
 
     ''' <summary>
     ''' Gives the PictureBox a bitmap of its current size only when it has none or ReDoImage is set.
-    ''' An existing image is kept, so Translucido then has no effect. A zero width or height makes
-    ''' the Bitmap constructor throw.
+    ''' An existing image is kept, so Translucido then has no effect; one replaced by ReDoImage is
+    ''' disposed. A zero width or height makes the Bitmap constructor throw.
     ''' </summary>
     Public Sub ImageInPBox(PBox As PictureBox, Optional Translucido As Boolean = False, Optional ReDoImage As Boolean = False)
 
@@ -543,7 +543,9 @@ Public Module Drawer
                     G.Clear(Color.White)
                 End If
             End Using
+            Dim old As Image = PBox.Image
             PBox.Image = bmp
+            If old IsNot Nothing Then old.Dispose()
         End If
     End Sub
 
@@ -625,15 +627,16 @@ Public Module Drawer
             Dim b As New SolidBrush(BackImage.GetPixel(0, 0))
             G.FillRectangle(b, Rpuro)
             Rpuro.X = TopImage.Width \ 2 + 1
-            b = New SolidBrush(BackImage.GetPixel(BackImage.Width - 1, 0))
+            b.Color = BackImage.GetPixel(BackImage.Width - 1, 0)
             G.FillRectangle(b, Rpuro)
             Rpuro.X = 0
             Rpuro.Y = TopImage.Height \ 2 + 1
-            b = New SolidBrush(BackImage.GetPixel(0, BackImage.Height - 1))
+            b.Color = BackImage.GetPixel(0, BackImage.Height - 1)
             G.FillRectangle(b, Rpuro)
             Rpuro.X = TopImage.Width \ 2 + 1
-            b = New SolidBrush(BackImage.GetPixel(BackImage.Width - 1, BackImage.Height - 1))
+            b.Color = BackImage.GetPixel(BackImage.Width - 1, BackImage.Height - 1)
             G.FillRectangle(b, Rpuro)
+            b.Dispose()
 
 
         End Using
@@ -690,6 +693,7 @@ Public Module Drawer
         Marshal.Copy(data1, 0, sourcethr1, totalsize) ' copia el arreglo de bytes a TopImage
 
         CompositeBitmap.UnlockBits(bitmapdata2)
+        CompositeBitmap.Dispose()
 
         TopImage.UnlockBits(bitmapdata1)
 
