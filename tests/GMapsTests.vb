@@ -47,6 +47,12 @@ Public Class GMapsTests
         Assert.Contains("Ciudad Universitaria", r(3).formattedAddress)
     End Sub
 
+    ' "#" in an address part is sent encoded, not taken as the end of the query.
+    <Fact>
+    Public Sub HashInAddressPartReachesTheService()
+        Assert.StartsWith("Madero 10, Centro", Ask("Madero", "#10", "Centro", "06000")(0).formattedAddress)
+    End Sub
+
     <Fact>
     Public Sub NoMatchOrBlankField()
         Dim r = Ask("Calle Inexistente", "1", "Centro", "06000")
@@ -112,5 +118,29 @@ Public Class GMapsTests
         ' Escapes are kept as written (not decoded); commas and braces inside text don't end it.
         Assert.Equal("C\/ Ju\u00e1rez, {1}", o("t").jValue.jText)
         Assert.Equal(2.25, o("n").jValue.jNumber)
+    End Sub
+
+    ' Serializer output: a space after the colon, a line break before the closer, a brace or an
+    ' escaped quote inside text.
+    <Theory>
+    <InlineData("{""k"": true, ""t"": ""x"", ""n"": 2}")>
+    <InlineData("{""n"":2,""k"":true" & vbLf & "}")>
+    <InlineData("{""t"":""a}b"",""k"":true,""n"":2}")>
+    <InlineData("{""t"":""say \""hi\"""",""k"":true,""n"":2}")>
+    Public Sub JsonReadsSerializerOutput(text As String)
+        Dim o = GMaps.JSON.factoryJSON(text)
+        Assert.Equal(2.0, o("n").jValue.jNumber)
+        Assert.Equal(GMaps.JSON.valueJSON.jBoolType._true, o("k").jValue.jBool)
+    End Sub
+
+    <Fact>
+    Public Sub JsonNumberIgnoresCommaDecimalCulture()
+        Dim culture = Threading.Thread.CurrentThread.CurrentCulture
+        Try
+            Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("es-ES")
+            Assert.Equal(19.4342, GMaps.JSON.factoryJSON("{""lat"":19.4342}")("lat").jValue.jNumber)
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = culture
+        End Try
     End Sub
 End Class

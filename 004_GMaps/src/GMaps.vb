@@ -106,8 +106,9 @@ Public Class GMaps
                     validar = False
                     Exit For
                 Else
-                    ' Spaces become "+", the query-string form of a space.
-                    Dir(i) = Dir(i).Replace(" ", "+")
+                    ' URL-encoded: spaces become "+", the query-string form of a space, and "&", "#"
+                    ' or "+" are escaped so they stay part of the address.
+                    Dir(i) = WebUtility.UrlEncode(Dir(i))
                 End If
             Next
 

@@ -93,7 +93,7 @@ Public Class JSON
             Return canBeJson
         End Function
         ''' <summary>
-        ''' Returns a 0-based offset for Substring. A leading ":" or " : " is skipped as it stands.
+        ''' Returns a 0-based offset for Substring. A leading ":" with the spaces after it, or " : ", is skipped.
         ''' Otherwise it skips spaces after an optional leading line feed, and the final decrement
         ''' turns Mid's 1-based position into an offset.
         ''' </summary>
@@ -101,6 +101,9 @@ Public Class JSON
             Dim ini As Integer = -1
             If Left(texto, 1) = ":" Then
                 ini = 1
+                While Mid(texto, ini + 1, 1) = " "
+                    ini += 1
+                End While
             Else
                 If Left(texto, 3) = " : " Then
                     ini = 3
@@ -257,7 +260,7 @@ Public Class JSON
                         End If
                     Next
                 Case jValueType.vNumber
-                    _jNumber = CDbl(itemContent)
+                    _jNumber = Double.Parse(itemContent, Globalization.NumberStyles.Float, Globalization.CultureInfo.InvariantCulture)
                     ret = True
                 Case jValueType.vObject
                     ' The braces removed by InsideChar are put back because factoryJSON expects
@@ -311,7 +314,8 @@ Public Class JSON
     ''' Finds the first OpenCh and the CloseCh that balances it. Returns the text between them and
     ''' sets ReturnRemain to what follows the closer. Example: "{a{b}c}x" gives "a{b}c" with remain
     ''' "x". Empty content returns Nothing but still skips past the pair. With no match it returns
-    ''' Nothing and ReturnRemain is the whole text.
+    ''' Nothing and ReturnRemain is the whole text. Characters inside quoted text, and escaped
+    ''' quotes, are not counted: the search runs on Marca, where they are blanked.
     ''' </summary>
     Private Shared Function InsideChar(ByVal Texto As String, ByVal OpenCh As String, ByVal CloseCh As String, Optional ByRef ReturnRemain As String = Nothing) As String
         Dim retorno As String = Nothing,
@@ -320,10 +324,23 @@ Public Class JSON
                     qOpen As Integer = 0,
                     qClose As Integer = 0,
                     Open As Integer = 0,
-                    Close As Integer = 0
+                    Close As Integer = 0,
+                    Marca As Char() = If(Texto, "").ToCharArray(),
+                    EnTexto As Boolean = False
+        For k As Integer = 0 To Marca.Length - 1
+            If EnTexto AndAlso Marca(k) = "\"c AndAlso k + 1 < Marca.Length Then
+                Marca(k) = "_"c
+                k += 1
+                Marca(k) = "_"c
+            ElseIf Marca(k) = Chr(34) Then
+                EnTexto = Not EnTexto
+            ElseIf EnTexto Then
+                Marca(k) = "_"c
+            End If
+        Next
 
         Do
-            Inicio = InStr(Inicio, Texto, OpenCh)
+            Inicio = InStr(Inicio, New String(Marca), OpenCh)
             ' The scan stops once no further opener lies before the latest closer. For quotes the
             ' opener and closer are the same character, so this search lands on the closing quote
             ' itself and ends after one pair. Example: ""ab":1" gives "ab" with remain ":1".
@@ -350,7 +367,7 @@ Public Class JSON
                 Open = Inicio
                 Cierre = Inicio - 1
             End If
-            Cierre = InStr(Cierre + 1, Texto, CloseCh)
+            Cierre = InStr(Cierre + 1, New String(Marca), CloseCh)
             If Cierre = 0 Then
                 retorno = Nothing
                 ReturnRemain = Texto
@@ -376,7 +393,7 @@ Public Class JSON
 
         ' Bool and number text runs up to the first comma, or to the end when there is none. For
         ' the last value this relies on InsideChar having already removed the closing brace or
-        ' bracket.
+        ' bracket. Whitespace around the word, as a line break before the closer, is ignored.
         sep = InStr(Texto, ",")
         If sep > 0 Then
             retorno = Texto.Substring(0, sep - 1)
@@ -387,7 +404,7 @@ Public Class JSON
         End If
 
         For index = 0 To 2
-            If StrComp(retorno, arrBool(index), CompareMethod.Text) = 0 Then
+            If StrComp(retorno.Trim(), arrBool(index), CompareMethod.Text) = 0 Then
                 retorno = arrBool(index)
                 isFound = True
                 Exit For
@@ -417,11 +434,10 @@ Public Class JSON
             retorno = Texto
             returnRemain = Nothing
         End If
-        ' The implicit String-to-Double conversion throws on text that is not numeric, and that is
-        ' how a non-number is rejected. The conversion follows the current culture's number
-        ' format.
+        ' The String-to-Double conversion throws on text that is not numeric, and that is how a
+        ' non-number is rejected. JSON numbers use a decimal point whatever the current culture.
         Try
-            returnDbl = retorno
+            returnDbl = Double.Parse(retorno, Globalization.NumberStyles.Float, Globalization.CultureInfo.InvariantCulture)
             returnOK = True
         Catch ex As Exception
             returnOK = False
