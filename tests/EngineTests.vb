@@ -77,6 +77,43 @@ Public Class EngineTests
         Assert.NotEqual("", g.ReadGRNFromFile(b & ".grd"))
     End Sub
 
+    ' West of the lake bed (grid 2 Ts about 0.55, Tmin below 0.5): the blend toward 1 is clamped at 0,
+    ' so the Tmin epoch keeps the input spectrum.
+    <Fact>
+    Public Sub EpochBelowHalfSecondKeepsInputSpectrum()
+        Dim esp = Motor()
+        Dim f = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
+        Dim curvas = CType(GetType(NorvaDex.Esp).GetMethod("CalculaEspectros", f).Invoke(esp, {New PointType(-99.23, 19.38, 0)}), WELTEZO.MiniGraph.Curva())
+        Dim entrada = CType(GetType(NorvaDex.Esp).GetField("EspectroEntrada", f).GetValue(esp), WELTEZO.MiniGraph.Curva)
+        For i = 1 To curvas(6).NumPuntos
+            Assert.Equal(entrada.To_GetY(curvas(6).X(i)), curvas(6).Y(i), 9)
+        Next
+    End Sub
+
+    ' Two levels: at or above the top level the top level's value is used.
+    <Fact>
+    Public Sub FTAtTopLevelUsesTopLevel()
+        Dim f As New FTSitioSismo(1, {0, 0.1, 0.2}, {0, 0.5, 1.0})
+        For k = 1 To 2
+            f.SetFTValue(1, 1, k, 1)
+            f.SetFTValue(1, 2, k, 3)
+        Next
+        Assert.Equal(3.0!, f.GetFTInterLevelAndPeriod(1, 0.2, 0.5))
+    End Sub
+
+    ' A grid made with sigma writes one sigma record per cell, as many bytes as the .ft file.
+    <Fact>
+    Public Sub MallaWithSigmaWritesSigmaRecords()
+        Dim b = Temporal("DSAA", "2 1", "0 1", "0 1", "0 1", "1 1")
+        Dim w As New MallaEfectosSitioSismo
+        w.OpenCreateWithSigma(b, 1, {0, 0.1}, {0, 0.5})
+        Dim f As New FTSitioSismo(1, {0, 0.1}, {0, 0.5})
+        w.AddEfectosPunto(f, f)
+        w.AddEfectosPunto(f, f)
+        w.Close()
+        Assert.Equal(New FileInfo(b & ".ft").Length, New FileInfo(b & ".sig").Length)
+    End Sub
+
     ' 2 × 2 cells, 2 levels, 3 periods written cell by cell; the cell with Ts = 0 reads as unit FT.
     <Fact>
     Public Sub MallaWritesAndReadsTransferFunctions()

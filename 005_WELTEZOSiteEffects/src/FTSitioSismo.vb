@@ -242,11 +242,11 @@
     ''' </summary>
     Private Function GetIndiceNivel(ByVal Amax As Double) As Integer
         ' Below the first level index 1 is returned, so I1 = I2 = 1 and the first level's
-        ' value is used as is.
+        ' value is used as is. At or above the last level the top segment is used.
         If Amax <= mvarAcel(1) Then
             Return 1
         ElseIf Amax >= mvarAcel(NumNiveles) Then
-            Return NumNiveles - 1
+            Return NumNiveles
         Else
             For i As Integer = 2 To NumNiveles
                 If mvarAcel(i) >= Amax Then Return i

@@ -56,6 +56,7 @@ Public Class MallaEfectosSitioSismo
     ' Abre el flujo para leer de él todas las mallas
     mvarFs = New FileStream(newArchivoBase & ".ft", FileMode.Create, FileAccess.Write)
     mvarFsSigma = New FileStream(newArchivoBase & ".sig", FileMode.Create, FileAccess.Write)
+    mvarHaySigma = True
 
     ' Guarda en el archivo de malla los valores
     mvarNumTiposSismo = newTipos
@@ -212,7 +213,13 @@ Public Class MallaEfectosSitioSismo
     Dim myInstance As New MallaEfectosSitioSismo
     Dim errores As ArrayList
 
-    errores = myInstance.OpenRead(fileBaseName)
+    Try
+      errores = myInstance.OpenRead(fileBaseName)
+    Catch
+      ' A header that cannot be read leaves the .ft stream open: close it before passing the error on.
+      If Not IsNothing(myInstance.mvarFs) Then myInstance.mvarFs.Close()
+      Throw
+    End Try
     ' Close is called only if OpenRead got as far as opening the .ft stream.
     If Not IsNothing(myInstance.mvarFs) Then
       myInstance.Close()
@@ -723,7 +730,7 @@ Public Class MallaEfectosSitioSismo
 
       ' Controlar el evento
       If ix Mod 20 = 0 Then
-        RaiseEvent Avance(ix / res.Nx)
+        RaiseEvent Avance(100 * ix / res.Nx)
       End If
 
     Next

@@ -160,10 +160,10 @@ Public Class Esp
                 Dim Pseudo As Double = Espectro(i)
 
                 If Ts_Espectro < Ts_De_Filtrada Then
-                    ' Same blend as in the other versions, with the reference Ts taken from grid
-                    ' 2. The input ordinate is kept in Espectro_Salida and the result overwrites
-                    ' Espectro, which becomes the curve ordinates.
-                    Pseudo = 1.0 + (((Ts_Espectro - 0.5) / (Ts_De_Filtrada - 0.5)) ^ C * (Espectro(i) - 1.0))
+                    ' Same blend as in the other versions, ratio clamped at 0, with the reference Ts
+                    ' taken from grid 2. The input ordinate is kept in Espectro_Salida and the result
+                    ' overwrites Espectro, which becomes the curve ordinates.
+                    Pseudo = 1.0 + (Math.Max((Ts_Espectro - 0.5) / (Ts_De_Filtrada - 0.5), 0) ^ C * (Espectro(i) - 1.0))
                 End If
 
                 Espectro(i) = Espectro_Salida(i) * Pseudo

@@ -130,7 +130,7 @@ Public Class Curva
         If index > 0 And index <= NumPuntos Then
             mvarY(index) = value
         Else
-            Throw New InvalidCastException("An attempt has been made to reach an inexistent index: " & index)
+            Throw New IndexOutOfRangeException("An attempt has been made to reach an inexistent index: " & index)
         End If
     End Sub
 
@@ -176,11 +176,11 @@ Public Class Curva
         mvarYmax = -1.0E+20
 
         ' Array input is read as 1-based: element 0 is ignored and the upper bound is the count.
-        ' Example: {0, 0.5, 1} loads two points. Nmax ≤ 0 means no limit.
+        ' Example: {0, 0.5, 1} loads two points. Nmax ≤ 0 means no limit; an empty array loads none.
         Dim lenX As Integer = UBound(newX)
         Dim lenY As Integer = UBound(newY)
         Dim Nmin As Integer = Math.Min(lenX, lenY)
-        Dim Ntot = If(Nmax > 0, Math.Min(Nmin, Nmax), Nmin)
+        Dim Ntot = Math.Max(If(Nmax > 0, Math.Min(Nmin, Nmax), Nmin), 0)
         ReDim mvarX(Ntot), mvarY(Ntot)
         For i = 1 To Ntot
             mvarX(i) = newX(i)
