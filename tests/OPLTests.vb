@@ -17,6 +17,13 @@ Public Class OPLTests
     End Sub
 
     <Fact>
+    Public Sub BarycentreKeepsNegativeCoordinates()
+        Dim b = New Fabrica().GetPoligono(New Double(,) {{-3, -1, -1, -3}, {-3, -3, -1, -1}}).Baricentro
+        Assert.Equal(-2.0, b.X, 9)
+        Assert.Equal(-2.0, b.Y, 9)
+    End Sub
+
+    <Fact>
     Public Sub GetPoligonoRejectsSelfIntersectingOutline()
         Assert.Null(New Fabrica().GetPoligono(New Double(,) {{0, 2, 2, 0}, {0, 2, 0, 2}}))
     End Sub

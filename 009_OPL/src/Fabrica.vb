@@ -106,9 +106,6 @@ Public Class Fabrica
                         ' Collinear vertices make dbArea zero, and Double division then yields
                         ' NaN or infinity, not an exception.
                         ResultadoBaricentro(n) = ResultadoBaricentro(n) / (dbArea * 3)
-                        If ResultadoBaricentro(n) < 0 Then
-                            ResultadoBaricentro(n) = (-1) * ResultadoBaricentro(n)
-                        End If
                     Next
                     P = New Verti(ResultadoBaricentro(0), ResultadoBaricentro(1))
                 End If
