@@ -245,7 +245,8 @@ Public Module Operacion
             ValorTemp = y1 - y0
             If InterpolaLineal Then
                 ' This overload solves for x, returning the x at which the line through the two
-                ' points reaches y.
+                ' points reaches y. Equal y0 and y1 go to the x0 fallback below.
+                If ValorTemp = 0 Then Throw New DivideByZeroException()
                 ValorTemp = (x1 - x0) / (ValorTemp)
                 ValorTemp *= y - y0
                 ValorTemp += x0
@@ -274,6 +275,8 @@ Public Module Operacion
 
         Try
             If InterpolaLineal Then
+                ' With delta zero the catch below returns y0.
+                If delta = 0 Then Throw New DivideByZeroException()
                 ValorTemp = (y1 - y0) / delta
                 ValorTemp *= nP
                 ValorTemp += y0
