@@ -147,9 +147,9 @@ Public Class LoadAssemblies
     End Function
     '-----------------------------------------------------------------------------------------------------------
     Public Sub Terminate()
-        ' After a failed load this does nothing, so Load keeps returning False.
+        ' After a failed load only the resolve handler is removed, so Load keeps returning False.
+        RemoveHandler AppDomain.CurrentDomain.AssemblyResolve, AddressOf MyResolveEventHandler
         If LoadState Then
-            RemoveHandler AppDomain.CurrentDomain.AssemblyResolve, AddressOf MyResolveEventHandler
             v_Loaded = False
             v_loadedState = False
             v_folder = Nothing
