@@ -51,6 +51,39 @@ Public Class PDFObjectTests
         Assert.Contains("/Type /Pages" & vbCrLf & "/Kids [3 0 R" & vbCrLf & "]" & vbCrLf & "/Count 1", s)
     End Sub
 
+    ' AddImage and AddTable report success; an image given no size is drawn at the point size that
+    ' the layout reserves for it (40 x 20 px at 96 dpi = 30 x 15 points), not at its pixel size.
+    <Fact>
+    Public Sub AddImageAndAddTableReportSuccessAndUnsizedImageKeepsItsPointSize()
+        Dim doc As New objFile
+        Dim par As New objFile.parrafo(Properties.ParagAligne.Left)
+        doc.AddPage(Properties.PageSize.Letter, 3, 3, 2, 2)
+        doc.AddParagraph("Mapa", par, New objFile.fuente(Properties.TextFont.Helvetica, 12))
+        Assert.True(doc.AddTable(New objFile.table(par, New objFile.fuente(Properties.TextFont.Helvetica, 12), par)))
+        Dim img As New Bitmap(40, 20)
+        img.SetResolution(96, 96)
+        Assert.True(doc.AddImage(img, par))
+        Dim file As String = Path.Combine(Path.GetTempPath(), "PDFObjectTests-img.pdf")
+        Assert.True(New Writer().writeToFile(doc, file))
+        Assert.Contains(vbCrLf & "30 0 0 15 0 0 cm" & vbCrLf, Encoding.ASCII.GetString(IO.File.ReadAllBytes(file)))
+    End Sub
+
+    ' A word wider than the panel takes a line of its own instead of wrapping forever.
+    <Fact>
+    Public Sub ParagraphPutsOverwideWordOnItsOwnLine()
+        Dim doc As New objFile
+        doc.AddPage(Properties.PageSize.Letter, 3, 3, 2, 2)
+        Dim word As New String("W"c, 60)
+        Dim t As New Threading.Thread(Sub() doc.AddParagraph(word & " fin", New objFile.parrafo, New objFile.fuente(Properties.TextFont.Helvetica, 12))) With {.IsBackground = True}
+        t.Start()
+        Assert.True(t.Join(30000))
+        Dim file As String = Path.Combine(Path.GetTempPath(), "PDFObjectTests-wrap.pdf")
+        Assert.True(New Writer().writeToFile(doc, file))
+        Dim s As String = Encoding.ASCII.GetString(IO.File.ReadAllBytes(file))
+        Assert.Contains("(" & word & " ) Tj", s)
+        Assert.Contains("(fin) Tj", s)
+    End Sub
+
     <Fact>
     Public Sub WriterReportsFileThatCannotBeMade()
         Assert.False(New Writer().writeToFile(New objFile, Path.Combine(Path.GetTempPath(), "no-such-dir-sasid", "x.pdf")))

@@ -252,7 +252,7 @@ Public Module Properties
             Case TextFont.Helvetica, TextFont.Times_Roman : Return System.Drawing.FontStyle.Regular
             Case TextFont.Helvetica_Bold, TextFont.Times_Bold : Return System.Drawing.FontStyle.Bold
             Case TextFont.Helvetica_Oblique, TextFont.Times_Italic : Return System.Drawing.FontStyle.Italic
-            Case TextFont.Helvetica_BoldOblique, TextFont.Times_BoldItalic : Return System.Drawing.FontStyle.Regular
+            Case TextFont.Helvetica_BoldOblique, TextFont.Times_BoldItalic : Return System.Drawing.FontStyle.Bold Or System.Drawing.FontStyle.Italic
 
 
         End Select
@@ -324,10 +324,10 @@ Public Module Properties
     End Enum
 
     ''' <summary>
-    ''' Wraps Texto into lines that fit inPanel.boundaryWidth after both indents. Each output
-    ''' array gets one entry per line: text, left offset and flags, where only MFirstLine(0) is
-    ''' True and MInLine is always False. Returns {x after the last line, posY plus the sum of
-    ''' all line heights}.
+    ''' Wraps Texto into lines that fit inPanel.boundaryWidth after both indents; a word wider
+    ''' than that takes a line of its own. Each output array gets one entry per line: text, left
+    ''' offset and flags, where only MFirstLine(0) is True and MInLine is always False. Returns
+    ''' {x after the last line, posY plus the sum of all line heights}.
     ''' </summary>
     Public Function processTextInPanel(ByVal Texto As String, ByVal mainPara As objFile.parrafo, _
              ByVal mainFont As objFile.fuente, ByVal inPanel As objFile.pdfPanel, ByVal posX As Integer, _
@@ -403,12 +403,14 @@ Public Module Properties
 
                 Else
 
-                    ' The line keeps only what fitted on earlier passes; the remainder
-                    ' restarts at index 0 for the next line.
+                    ' The line keeps only what fitted on earlier passes, or the whole
+                    ' chunk when nothing fitted; the remainder restarts at index 0 for
+                    ' the next line.
+                    If intEscritas = 0 Then intEscritas = LenTrimableChars + 1
                     MReturnText(numLine) = InText.Substring(0, intEscritas)
                     InText = InText.Substring(intEscritas)
                     intLenTexto = InText.Length()
-                    NlenTrimable = False
+                    NlenTrimable = intLenTexto = 0
                     Exit Do
 
                 End If
@@ -444,7 +446,7 @@ Public Module Properties
             Select Case mainPara.Alineacion
 
                 Case ParagAligne.Center : MSangriaIzq(numLine) = ((inPanel.boundaryWidth - widthPanel) / 2) + mainPara.Sangria(False)
-                Case ParagAligne.Right : MSangriaIzq(numLine) = inPanel.boundaryWidth - widthPanel
+                Case ParagAligne.Right : MSangriaIzq(numLine) = inPanel.boundaryWidth - widthPanel + mainPara.Sangria(False)
                 Case Else : MSangriaIzq(numLine) = mainPara.Sangria(False)
 
             End Select
@@ -507,7 +509,7 @@ Public Module Properties
             Using sf As New StringFormat()
                 Dim _rect As New RectangleF(0.0F, 0.0F, 10000.0F, 10000.0F)
                 Dim ranges As CharacterRange() = {New CharacterRange(0, texto.Length())}
-                Dim regions As Region() = {New Region(), New Region()}
+                Dim regions As Region()
 
 
                 sf.SetMeasurableCharacterRanges(ranges)
@@ -517,7 +519,7 @@ Public Module Properties
                     Using measuringGraphics As Graphics = Graphics.FromImage(textimg)
 
 
-                        Dim collection As New System.Drawing.Text.InstalledFontCollection
+                        Using collection As New System.Drawing.Text.InstalledFontCollection
                         ' The family is picked by the index stored by FindFontFamilyNumber, so
                         ' it relies on the installed font list keeping the same order.
                         Using fm As New FontFamily(collection.Families(FontFamilyNumber(withfont)).Name)
@@ -529,10 +531,11 @@ Public Module Properties
 
 
                                 _rect = regions(0).GetBounds(measuringGraphics)
+                                regions(0).Dispose()
 
                                 ' Values are pixels at the Graphics resolution; at 96 dpi a
                                 ' 128 pixel width becomes 128 * 72 / 96 = 96 points.
-                                posiciontex(0) = _rect.Width - _rect.Left
+                                posiciontex(0) = _rect.Width
                                 posiciontex(1) = _rect.Bottom
 
                                 'conversion de resolucion de objeto Graphics a    72 dpi
@@ -540,6 +543,7 @@ Public Module Properties
                                 posiciontex(1) = posiciontex(1) * 72 / measuringGraphics.DpiY
 
                             End Using
+                        End Using
                         End Using
                     End Using
                 End Using

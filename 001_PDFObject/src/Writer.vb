@@ -7,8 +7,8 @@ Public Class Writer
     ''' <summary>
     ''' Writes header, objects, cross-reference table, trailer and end marker in that order,
     ''' tracking the byte offset of each. Object i of PDFfile is numbered i + 1, matching
-    ''' refTable(i + 1). Returns False when there are no objects or the header, table, trailer
-    ''' or end marker writes nothing; the file keeps what was already written.
+    ''' refTable(i + 1). Returns False when there are no objects or the header, an object, the
+    ''' table, trailer or end marker writes nothing; the file keeps what was already written.
     ''' </summary>
     Private Function mainWrite(ByRef PDFfile As objFile, ByRef ioFile As FileStream) As Boolean
         'Writes to file all products of a pdf file object
@@ -38,7 +38,9 @@ Public Class Writer
                 ' Offsets are byte counts, valid because writeText emits one byte per
                 ' character. Entry 0 stays for the free-list head.
                 refTable(i + 1) = filePos
-                filePos = filePos + writeObjContent(PDFfile.objPDF(i), ioFile)
+                msgWrite = writeObjContent(PDFfile.objPDF(i), ioFile)
+                mainWrite = mainWrite And msgWrite > 0
+                filePos = filePos + msgWrite
 
             Next i
 

@@ -126,7 +126,7 @@ Public Class objFile
         Return addHeaderFooter(TextToProcess, paragraphProp, fontProp, True)
     End Function
     Public Function AddImage(ByRef imagen As Bitmap, ByVal paragraphProp As parrafo, Optional ByVal Height_cm As Single = -1, Optional ByVal Width_cm As Single = -1) As Boolean
-        Dim result As Boolean
+        Dim result As Boolean = True
         Dim _sizeHeight As Integer
         Dim _posY As Integer
         Dim _sizeWidth As Integer
@@ -208,13 +208,9 @@ Public Class objFile
         'crear el container para almacener a la imagen con parent de pagina
         _content = AddOneObject(obj.tipo.content, _content.Parent, pdfContent.tipo.imagen)
         ' The image gets its own container of type imagen under the same page. Because it replaces
-        ' _content, the next AddText finds a non-text container and opens a new text one. Without
-        ' a size, that container scales the image by the bitmap's pixel width and height.
-        If Height_cm > 0 Or Width_cm > 0 Then
-            _content.AddImage(newImage, _posX, _posY, _sizeHeight, _sizeWidth)
-        Else
-            _content.AddImage(newImage, _posX, _posY)
-        End If
+        ' _content, the next AddText finds a non-text container and opens a new text one. The
+        ' image is drawn at the point size laid out above, also when no size was given.
+        _content.AddImage(newImage, _posX, _posY, _sizeHeight, _sizeWidth)
         With _content.Parent.Panel
             ' The used space now reaches the image's bottom edge. Continuing the example: 792 -
             ' 429 - 57 = 306. The space-after kept next is collapsed with the following block's
@@ -332,7 +328,7 @@ Public Class objFile
         Return result
     End Function
     Public Function AddTable(ByRef theTable As table) As Boolean
-        Dim result As Boolean
+        Dim result As Boolean = True
         Dim _objDraw As obj
         Dim _iniPos(1, 1) As Integer
         Dim _renglones As Integer
