@@ -315,7 +315,7 @@ Public Class JSON
     ''' sets ReturnRemain to what follows the closer. Example: "{a{b}c}x" gives "a{b}c" with remain
     ''' "x". Empty content returns Nothing but still skips past the pair. With no match it returns
     ''' Nothing and ReturnRemain is the whole text. Characters inside quoted text, and escaped
-    ''' quotes, are not counted: the search runs on Marca, where they are blanked.
+    ''' quotes, are not counted: the search runs on Busca, a copy where they are blanked.
     ''' </summary>
     Private Shared Function InsideChar(ByVal Texto As String, ByVal OpenCh As String, ByVal CloseCh As String, Optional ByRef ReturnRemain As String = Nothing) As String
         Dim retorno As String = Nothing,
@@ -338,9 +338,10 @@ Public Class JSON
                 Marca(k) = "_"c
             End If
         Next
+        Dim Busca As New String(Marca)
 
         Do
-            Inicio = InStr(Inicio, New String(Marca), OpenCh)
+            Inicio = InStr(Inicio, Busca, OpenCh)
             ' The scan stops once no further opener lies before the latest closer. For quotes the
             ' opener and closer are the same character, so this search lands on the closing quote
             ' itself and ends after one pair. Example: ""ab":1" gives "ab" with remain ":1".
@@ -367,7 +368,7 @@ Public Class JSON
                 Open = Inicio
                 Cierre = Inicio - 1
             End If
-            Cierre = InStr(Cierre + 1, New String(Marca), CloseCh)
+            Cierre = InStr(Cierre + 1, Busca, CloseCh)
             If Cierre = 0 Then
                 retorno = Nothing
                 ReturnRemain = Texto
