@@ -1,5 +1,5 @@
 ' Geocoding stand-in for SASID: a small HTTP server on 127.0.0.1 that takes the place of the outside
-' geocoding service that GMaps (004_GMaps) calls, which cannot be reached here. Start it with
+' geocoding service that GMaps (GMaps) calls, which cannot be reached here. Start it with
 '   mono Geocoder.exe [port]        (default port 8765)
 ' and point GMaps' setting BaseURL at http://127.0.0.1:<port>/maps/api/geocode/json?address=
 ' Each GET request's "address" parameter (as GMaps builds it: "street number, colonia, postal code,
