@@ -5,7 +5,7 @@ Imports WELTEZO.FileTypes
 Imports WELTEZO.SiteEffects
 
 Public Class EngineTests
-    ' The shipped sample grids (010_SASIDA/data/System, copied beside App.dll) with every epoch included.
+    ' The shipped sample grids (SASIDA/data/System, copied beside App.dll) with every epoch included.
     Friend Shared Function Motor() As NorvaDex.Esp
         Dim esp As New NorvaDex.Esp
         Assert.True(esp.CargaForma(New Boolean() {True, True, True, True, True, True}))
