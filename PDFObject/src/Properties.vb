@@ -25,7 +25,7 @@ Public Module Properties
         Optional ByVal DBCS As Boolean = False) As Integer
 
         Dim functionCodeW As Integer
-        Dim countChar_29 As Integer
+        Dim countChar As Integer
         If Character = Nothing Then
             CodeW = 0
             Exit Function
@@ -42,19 +42,19 @@ Public Module Properties
             End If
         Else
 
-            For countChar_29 = &H80 To &H9F
+            For countChar = &H80 To &H9F
 
                 ' StrComp returns 0 on a match, which equals False, so this branch runs when
                 ' the character is one of Chr(&H80) to Chr(&H9F) under a text comparison.
                 ' Under code page 1252 the euro sign then yields 128 rather than 8364.
-                If StrComp(Character, Chr(countChar_29), CompareMethod.Text) = False Then
+                If StrComp(Character, Chr(countChar), CompareMethod.Text) = False Then
 
                     functionCodeW = Asc(Character)
                     Exit For
 
                 End If
 
-            Next countChar_29
+            Next countChar
             ' Characters outside that range fall back to the Unicode value.
             If functionCodeW = 0 Then
                 functionCodeW = AscW(Character)
