@@ -80,7 +80,7 @@ Public Class Writer
     End Property
 
     Private Function writeCrossRefTable(ByRef MTable As Integer(), ByRef ioFile As FileStream) As Integer
-        Dim aux As String
+        Dim offsetText As String
         Dim crossRefSize As Integer = MTable.Length
 
         If crossRefSize > 0 Then
@@ -100,12 +100,12 @@ Public Class Writer
             'Write lines
             For i As Integer = 1 To crossRefSize - 1
 
-                aux = MTable(i)
+                offsetText = MTable(i)
 
                 ' Offset 10 becomes "0000000010 00000 n".
-                If aux.Length < 10 Then aux = StrDup(10 - aux.Length, "0") & aux
+                If offsetText.Length < 10 Then offsetText = StrDup(10 - offsetText.Length, "0") & offsetText
 
-                writeCrossRefTable += writeText(aux & " 00000 n" & nwLine, ioFile)
+                writeCrossRefTable += writeText(offsetText & " 00000 n" & nwLine, ioFile)
 
             Next i
 
@@ -128,9 +128,7 @@ Public Class Writer
 
     Private Function writeHeader(ByRef ioFile As FileStream) As Integer
         'Writes header
-        Dim header As String = "%PDF-1.4" & nwLine
-
-        Return writeText(header, ioFile)
+        Return writeText("%PDF-1.4" & nwLine, ioFile)
 
     End Function
 
