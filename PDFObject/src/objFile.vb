@@ -450,7 +450,6 @@ Public Class objFile
         Dim _linkFont As Boolean = False
         Dim _indexFont As obj = Nothing
         Dim _indexCurrent As obj
-        Dim _indexResources() As obj
         Dim _indexResource As obj
 
         'revisar si por el contenedor actual se tiene un container valido que se pueda usar (con id solo de texto
@@ -482,10 +481,9 @@ Public Class objFile
         _indexCurrent = _content
         If _indexCurrent.UseStream Then
             'revisar si se tiene algun objeto font que contenga al font deseado por el container de texto
-            _indexResources = _objPDF       'revisar la lista completa de objetos activos en la tabla
             ' The whole object list is scanned, so one font object per TextFont serves every page.
             ' When several match, the last one wins.
-            For Each _indexResource In _indexResources
+            For Each _indexResource In _objPDF       'revisar la lista completa de objetos activos en la tabla
                 If _indexResource.objType = obj.tipo.font AndAlso _indexResource.objFont = withFont Then
                     _indexFont = _indexResource
                     _linkFont = True
