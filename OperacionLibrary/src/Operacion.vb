@@ -61,20 +61,20 @@ Public Module Operacion
         Dim mayornumero As Double
         Dim sumaultimos As Double = 0
         Dim PrimeraCifraDiferente As Double
-        Dim menorOmayor2 As Boolean
+        Dim buscaDecimales As Boolean
         Dim FrankenStep As Double
         'Si el número original no es mayor que una unidad, entonces uno intentará
         'usar otro método con sumas ponderadas
 
         mayornumero = Numero / NumDivisiones
         If mayornumero < 1 Then
-            menorOmayor2 = True
+            buscaDecimales = True
         Else
-            menorOmayor2 = False
+            buscaDecimales = False
         End If
 
 
-        If Not menorOmayor2 Then
+        If Not buscaDecimales Then
             Do
                 ' Takes the leading digit of the integer part and its power of ten, so 250 gives 2
                 ' with Exp=2, that is 200. Each pass then removes that amount from mayornumero.
@@ -83,7 +83,7 @@ Public Module Operacion
                 ' decimal search.
                 If Exp <= 0 AndAlso Decimales <= 0 Then
                     'Almacena porque será útil después
-                    menorOmayor2 = True
+                    buscaDecimales = True
                     Exit Do
                 End If
                 'to get the right number has to be modified with Exp
@@ -107,7 +107,7 @@ Public Module Operacion
         'último número, que será mayor
 
         'De otra manera, encuentra el primer decimal 
-        If menorOmayor2 Then
+        If buscaDecimales Then
             'Buscando que sea estable si es menor
             Using miKahamSum As New KahamSum.KahamSum
                 Do
@@ -220,14 +220,14 @@ Public Module Operacion
         'Como en Exponente es la cifra anterior a la multiplicación por 10, usa el número
         'justo anterior a la última cifra.
         Dim NumeroTemp As Long
-        Dim numLong1 As Long
+        Dim PrimeraCifra As Long
 
         ' Returns the leading digit and leaves Contador as the number of digits minus one, so 473
         ' gives 4 with Contador=2.
         NumeroTemp = CLng(Fix(Number))
         Contador = 0
         Do
-            numLong1 = NumeroTemp
+            PrimeraCifra = NumeroTemp
             NumeroTemp \= 10
             If NumeroTemp <= 0 Then
                 Exit Do
@@ -235,7 +235,7 @@ Public Module Operacion
             Contador = Contador + 1
         Loop
 
-        Return numLong1
+        Return PrimeraCifra
     End Function
 
     Public Function Interpola(x0 As Double, x1 As Double, y0 As Double, y1 As Double, y As Double, Optional InterpolaLineal As Boolean = True) As Double
