@@ -148,9 +148,7 @@ Public Module Drawer
     Public Function RGBtoColor(fromRGB As RGB) As Color
         ' Color.FromArgb throws ArgumentException for a component outside 0..255, which only the
         ' unchecked RGB constructor can produce.
-        Dim ReturnColor As Color = Color.FromArgb(fromRGB.R, fromRGB.G, fromRGB.B)
-
-        Return ReturnColor
+        Return Color.FromArgb(fromRGB.R, fromRGB.G, fromRGB.B)
     End Function
 
 #End Region
@@ -203,17 +201,11 @@ Public Module Drawer
         Gr = Gr * V
         Bl = Bl * V
 
-        Dim aR, aG, aB As Integer
-
         ' Example: H 90, S 100, V 100 gives sector 1 with Qs 0.5 and Ps 0, so R 127.5, G 255, B 0.
         ' CInt rounds halves to even, so R becomes 128.
-        aR = CInt(Rd)
-        aG = CInt(Gr)
-        aB = CInt(Bl)
-
         ' Every component lies within 0..255 here, so the unchecked constructor keeps the RGB
         ' range.
-        Return New RGB(aR, aG, aB, True)
+        Return New RGB(CInt(Rd), CInt(Gr), CInt(Bl), True)
     End Function
 
     ''' <summary>
@@ -273,18 +265,15 @@ Public Module Drawer
         ' rounds to even. NaN or values beyond the Integer range make CInt throw; this overload
         ' then returns (0, 0).
         Try
-            Dim value As New Point(CInt(Math.Round(x, MidpointRounding.AwayFromZero)), CInt(Math.Round(y, MidpointRounding.AwayFromZero)))
-            Return value
+            Return New Point(CInt(Math.Round(x, MidpointRounding.AwayFromZero)), CInt(Math.Round(y, MidpointRounding.AwayFromZero)))
         Catch ex As Exception
-            Dim value As New Point(0, 0)
-            Return value
+            Return New Point(0, 0)
         End Try
     End Function
 
     Public Function CastPoint(x As Double, y As Double) As Point
         ' Same rounding, but here an overflow propagates to the caller.
-        Dim value As New Point(CInt(Math.Round(x, MidpointRounding.AwayFromZero)), CInt(Math.Round(y, MidpointRounding.AwayFromZero)))
-        Return value
+        Return New Point(CInt(Math.Round(x, MidpointRounding.AwayFromZero)), CInt(Math.Round(y, MidpointRounding.AwayFromZero)))
     End Function
 
 
@@ -566,8 +555,7 @@ Public Module Drawer
                     ' large sizes can overflow.
                     Dim NewWidth As Integer = ActualSize.Width * NewValue
                     NewWidth = NewWidth \ ActualSize.Height
-                    Dim ReturnValue As New Size(NewWidth, NewValue)
-                    Return ReturnValue
+                    Return New Size(NewWidth, NewValue)
                 End If
             Else
                 If NewValue = ActualSize.Width Then
@@ -575,8 +563,7 @@ Public Module Drawer
                 Else
                     Dim NewHeigth As Integer = ActualSize.Height * NewValue
                     NewHeigth = NewHeigth \ ActualSize.Width
-                    Dim ReturnValue As New Size(NewValue, NewHeigth)
-                    Return ReturnValue
+                    Return New Size(NewValue, NewHeigth)
                 End If
             End If
         Else
@@ -600,7 +587,7 @@ Public Module Drawer
         Dim totalsize As Integer
         Dim totalstep As Integer
         Dim bitmapread As Integer
-        Dim y As Integer
+        Dim ultimoByte As Integer
 
         Dim bitmapdata1 As BitmapData
         Dim sourcethr1 As IntPtr
@@ -668,10 +655,10 @@ Public Module Drawer
         'Realizar la semejanza
         bitmapread = 0
 
-        y = TopImage.Height * bitmapdata1.Stride - 1
+        ultimoByte = TopImage.Height * bitmapdata1.Stride - 1
 
 
-        Do While bitmapread <= y
+        Do While bitmapread <= ultimoByte
             ' 32-bit pixels are stored as blue, green, red, alpha, which is why blue is at offset
             ' 0 and red at offset 2.
             If data1(bitmapread) = blue Then
