@@ -299,7 +299,6 @@ Public Class Fabrica
             Dim Area As Double = 0
             Vueltas = 0
             Dim Result As Boolean
-            Dim Val_Temp As Double
             Dim Change As Boolean
             'INICIALIZING
             Result = False
@@ -324,14 +323,13 @@ Public Class Fabrica
                             If MV(j).Y > MV(i).Y Then
                                 If P.Y >= MV(i).Y AndAlso P.Y <= MV(j).Y Then
                                     If Not Area = 0 Then
-                                        Val_Temp = P.Y
                                         ' This keeps a vertex at P's height from being counted
                                         ' twice. The start vertex MV(j) never counts. The end
                                         ' vertex MV(i) counts only when the next edge keeps
                                         ' going the same way vertically, so a vertex the
                                         ' boundary passes through counts once and a peak or
                                         ' valley that only touches the ray counts zero times.
-                                        Select Case Val_Temp
+                                        Select Case P.Y
                                             Case MV(j).Y
                                                 Change = False
                                             Case MV(i).Y
@@ -378,8 +376,7 @@ Public Class Fabrica
                             Else
                                 If P.Y <= MV(i).Y AndAlso P.Y >= MV(j).Y Then
                                     If Not Area = 0 Then
-                                        Val_Temp = P.Y
-                                        Select Case Val_Temp
+                                        Select Case P.Y
                                             Case MV(j).Y
                                                 Change = False
                                             Case MV(i).Y
@@ -549,13 +546,13 @@ Public Class Fabrica
     ''' because all of its edges are adjacent.
     ''' </summary>
     Public Function EsComplejo(ByVal MV As Verti()) As Boolean
-        Dim Temp As Boolean = False
+        Dim Complejo As Boolean = False
         Dim ubMVertices As Integer
         Dim i, j, z, zi As Integer
         If Not MV Is Nothing Then
             ubMVertices = UBound(MV)
         Else
-            Temp = True
+            Complejo = True
             ubMVertices = -1
         End If
         If ubMVertices > 1 Then
@@ -571,39 +568,39 @@ Public Class Fabrica
                         If Not (MV(i).X = MV(zi).X AndAlso MV(i).Y = MV(zi).Y) Then
                             ' PointInRange includes its bounds, so a vertex resting on a
                             ' non-adjacent edge also makes the polygon complex.
-                            Temp = Intersectan(MV(z), MV(i), MV(j), MV(zi))
-                            If Temp Then
+                            Complejo = Intersectan(MV(z), MV(i), MV(j), MV(zi))
+                            If Complejo Then
                                 Exit For
                             End If
                         End If
                     End If
                     j = zi
                 Next zi
-                If Temp Then
+                If Complejo Then
                     Exit For
                 End If
                 z = i
             Next i
         End If
-        Return Temp
+        Return Complejo
     End Function
     ''' <summary>
     ''' Same test on a two-row array, where row 0 is passed as the X argument and row 1 as the Y
     ''' argument. A first dimension other than two rows counts as complex.
     ''' </summary>
     Public Function EsComplejo(ByVal MV(,) As Double) As Boolean
-        Dim Temp As Boolean = False
+        Dim Complejo As Boolean = False
         Dim ubMVertices As Integer
         Dim i, j, z, zi As Integer
         If Not MV Is Nothing Then
             If UBound(MV, 1) = 1 Then
                 ubMVertices = UBound(MV, 2)
             Else
-                Temp = True
+                Complejo = True
                 ubMVertices = -1
             End If
         Else
-            Temp = True
+            Complejo = True
             ubMVertices = -1
         End If
         If ubMVertices > 1 Then
@@ -613,21 +610,21 @@ Public Class Fabrica
                 For zi = ubMVertices - 1 To i Step -1
                     If Not (MV(0, z) = MV(0, j) AndAlso MV(1, z) = MV(1, j)) Then
                         If Not (MV(0, i) = MV(0, zi) AndAlso MV(1, i) = MV(1, zi)) Then
-                            Temp = Intersectan(MV(0, z), MV(1, z), MV(0, i), MV(1, i), MV(0, j), MV(1, j), MV(0, zi), MV(1, zi))
-                            If Temp Then
+                            Complejo = Intersectan(MV(0, z), MV(1, z), MV(0, i), MV(1, i), MV(0, j), MV(1, j), MV(0, zi), MV(1, zi))
+                            If Complejo Then
                                 Exit For
                             End If
                         End If
                     End If
                     j = zi
                 Next zi
-                If Temp Then
+                If Complejo Then
                     Exit For
                 End If
                 z = i
             Next i
         End If
-        Return Temp
+        Return Complejo
     End Function
     ''' <summary>
     ''' Returns Nothing for null input, a first dimension other than two rows, fewer than three
