@@ -205,12 +205,12 @@ Public Class Area
 
         RealiseMemory()
         Dim FactorCoordenadaPuntos As Coordenada = FactorCordenadaPixel.Invoke()
-        Dim punto1, P As Point
+        Dim pixelSupIzq, pixelInfDer As Point
 
         Dim Puntos As OPL.OPL.IPuntos
 
-        punto1 = CoordenadaToPixel.Invoke(SupIzq.Latitud, SupIzq.Longitud, FactorCoordenadaPuntos.Latitud, FactorCoordenadaPuntos.Longitud)
-        P = CoordenadaToPixel.Invoke(InfDer.Latitud, InfDer.Longitud, FactorCoordenadaPuntos.Latitud, FactorCoordenadaPuntos.Longitud)
+        pixelSupIzq = CoordenadaToPixel.Invoke(SupIzq.Latitud, SupIzq.Longitud, FactorCoordenadaPuntos.Latitud, FactorCoordenadaPuntos.Longitud)
+        pixelInfDer = CoordenadaToPixel.Invoke(InfDer.Latitud, InfDer.Longitud, FactorCoordenadaPuntos.Latitud, FactorCoordenadaPuntos.Longitud)
 
         Puntos = AreaPol.Puntos
         Dim F As Integer = Puntos.Count - 1
@@ -222,8 +222,8 @@ Public Class Area
             ' the rows of the loaded data.
             listPoints(i) = CoordenadaToPixel.Invoke(V.Y, V.X, FactorCoordenadaPuntos.Latitud, FactorCoordenadaPuntos.Longitud)
             ' Shifts every point so the top-left bounding corner lands on pixel (0,0).
-            listPoints(i).X -= punto1.X
-            listPoints(i).Y -= punto1.Y
+            listPoints(i).X -= pixelSupIzq.X
+            listPoints(i).Y -= pixelSupIzq.Y
             V = Nothing
         Next i
         Puntos = Nothing
@@ -232,8 +232,8 @@ Public Class Area
                 ' The width spans both corners inclusively. For example, corners at x 40 and 139
                 ' give 100 pixels. It is capped at the requested width plus the offset of the
                 ' top-left corner.
-                withSize.Width = Min(Convert.ToInt32(Math.Round(CDec(P.X - punto1.X + 1), MidpointRounding.AwayFromZero)), withSize.Width + Abs(punto1.X))
-                withSize.Height = Min(Convert.ToInt32(Math.Round(CDec(P.Y - punto1.Y + 1), MidpointRounding.AwayFromZero)), withSize.Height + Abs(punto1.Y))
+                withSize.Width = Min(pixelInfDer.X - pixelSupIzq.X + 1, withSize.Width + Abs(pixelSupIzq.X))
+                withSize.Height = Min(pixelInfDer.Y - pixelSupIzq.Y + 1, withSize.Height + Abs(pixelSupIzq.Y))
                 _MapaImage = New Bitmap(withSize.Width, withSize.Height)
                 ' The fill is painted before the outline, so the outline stays visible on selected
                 ' areas.

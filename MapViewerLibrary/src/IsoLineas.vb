@@ -188,12 +188,12 @@ Public Class IsoLineas
                     Dim ptr As IntPtr = bmData.Scan0
 
                     'obtenemos el tamaño total de la matriz 
-                    Dim num As Integer = Math.Abs(bmData.Stride) * _MapaImage.Height
-                    'creamos una matriz de Bytes del tamaño adecuado num 
-                    Dim rgbValues(num - 1) As Byte
+                    Dim tamañoTotal As Integer = Math.Abs(bmData.Stride) * _MapaImage.Height
+                    'creamos una matriz de Bytes del tamaño adecuado tamañoTotal 
+                    Dim rgbValues(tamañoTotal - 1) As Byte
 
                     'copiamos los bytes de ondr los recogemos , de ésta manera tendremos guardados en la matriz rgbValues los datos referentes a la imagen 
-                    System.Runtime.InteropServices.Marshal.Copy(ptr, rgbValues, 0, num)
+                    System.Runtime.InteropServices.Marshal.Copy(ptr, rgbValues, 0, tamañoTotal)
 
                     'Ahora todos los valores RGB de la imagen están guardados en 'rgbValues' 
                     'Recorremos los pixels ... 
@@ -259,7 +259,7 @@ Public Class IsoLineas
 
 
                     'Ahora, copiamos los valores de los bytes RGB de la matriz 'rgbValues' sobre la imagen 
-                    System.Runtime.InteropServices.Marshal.Copy(rgbValues, 0, ptr, num)
+                    System.Runtime.InteropServices.Marshal.Copy(rgbValues, 0, ptr, tamañoTotal)
 
                     'Por último, desbloqueamos la imagen 
                     _MapaImage.UnlockBits(bmData)

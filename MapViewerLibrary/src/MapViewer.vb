@@ -182,16 +182,16 @@ Public Class MapViewer
         'retornaria un puntos que solo servirian para la linea principal 
         Dim factor As Coordenada = FactorCordenadaPixel()
 
-        Dim ello, esta As Double
+        Dim longitud, latitud As Double
         'como no necesito cambiar el punto solo usare la varible
         With RecuadroMapa
             ' Inverse of CoordenadaToPixel for the same factor, relative to the map box's top-left
             ' corner.
-            esta = (punto.Y * factor.Latitud) + .SuperiorIzquierda.Latitud
-            ello = (punto.X * factor.Longitud) + .SuperiorIzquierda.Longitud
+            latitud = (punto.Y * factor.Latitud) + .SuperiorIzquierda.Latitud
+            longitud = (punto.X * factor.Longitud) + .SuperiorIzquierda.Longitud
         End With
 
-        Return New Coordenada(esta, ello)
+        Return New Coordenada(latitud, longitud)
     End Function
     Private Function PixelToCoordenada(punto As Point, factor As Coordenada) As Coordenada
         '________________________
@@ -200,14 +200,14 @@ Public Class MapViewer
         'se calcularia las coordenadas en funcion del recuardo y
         'retornaria un puntos que solo servirian para la linea principal 
 
-        Dim ello, esta As Double
+        Dim longitud, latitud As Double
         'como no necesito cambiar el punto solo usare la varible
         With RecuadroMapa
-            esta = (punto.Y * factor.Latitud) + .SuperiorIzquierda.Latitud
-            ello = (punto.X * factor.Longitud) + .SuperiorIzquierda.Longitud
+            latitud = (punto.Y * factor.Latitud) + .SuperiorIzquierda.Latitud
+            longitud = (punto.X * factor.Longitud) + .SuperiorIzquierda.Longitud
         End With
 
-        Return New Coordenada(esta, ello)
+        Return New Coordenada(latitud, longitud)
     End Function
     Private Sub CruzEnCoord(punto As Coordenada)
         ' Marks the exact pixel of the coordinate with a small cross.
@@ -420,10 +420,10 @@ Public Class MapViewer
         Estado = New Area
         Estado.Selected = True
         ReDim _municipio(15)
-        For i0 As Integer = 0 To 15
-            _municipio(i0) = New Area
+        For i As Integer = 0 To 15
+            _municipio(i) = New Area
             ' Pads to two digits: index 0 gives "Area02.txt" and index 15 gives "Area17.txt".
-            _municipio(i0).DataFileName = "Area" & StrDup(2 - Len(CStr(i0 + 2)), "0") & CStr(i0 + 2) & ".txt"
+            _municipio(i).DataFileName = "Area" & StrDup(2 - Len(CStr(i + 2)), "0") & CStr(i + 2) & ".txt"
         Next
 
         _recuadro = New MapRecuadro
@@ -742,19 +742,19 @@ Public Class MapViewer
             Ref = CoordenadaToPixel(Estado.SupIzq.Latitud, Estado.SupIzq.Longitud)
         End If
         If ShowAllMunicipios Then
-            Dim p4, p5 As Integer
+            Dim primero, ultimo As Integer
 
             ' -1 means all 16 areas, indexes 0 to 15. Any other value loads and draws only that
             ' index.
             If elMunicipio = -1 Then
-                p4 = 0
-                p5 = UBound(_municipio)
+                primero = 0
+                ultimo = UBound(_municipio)
             Else
-                p4 = elMunicipio
-                p5 = p4
+                primero = elMunicipio
+                ultimo = primero
             End If
 
-            For i As Integer = p4 To p5
+            For i As Integer = primero To ultimo
                 With _municipio(i)
                     .Load_Image(AddressOf FactorCordenadaPixel, AddressOf CoordenadaToPixel, MapPicture.Size)
                     ' Without an Estado image the area image is still loaded, but it is not drawn
