@@ -273,25 +273,25 @@ Public Class MapViewer
             CenterMap()
             'Elijo en este punto el MapAxis ya que este mantiene
             'Tamaños y proporciones (el MapPicture esta un poco "corrido"
-            Using im1 As New Bitmap(MapAxis.Width, MapAxis.Height)
+            Using imagenEjes As New Bitmap(MapAxis.Width, MapAxis.Height)
                 ' The chart sits at (0,0) in this control, so the picture's Location is also its
                 ' offset inside the chart bitmap. The picture is drawn second so it covers the
                 ' plot area.
-                MapAxis.DrawToBitmap(im1, MapAxis.ClientRectangle)
-                Using im2 As New Bitmap(MapPicture.Width, MapPicture.Height)
-                    MapPicture.DrawToBitmap(im2, MapPicture.ClientRectangle)
+                MapAxis.DrawToBitmap(imagenEjes, MapAxis.ClientRectangle)
+                Using imagenMapa As New Bitmap(MapPicture.Width, MapPicture.Height)
+                    MapPicture.DrawToBitmap(imagenMapa, MapPicture.ClientRectangle)
 
-                    im = New Bitmap(im1.Width, im1.Height)
+                    im = New Bitmap(imagenEjes.Width, imagenEjes.Height)
 
                     ' Make a Graphics object for the result Bitmap.
                     Using gr As Graphics = Graphics.FromImage(im)
                         'Un metodo medio raro...
                         gr.InterpolationMode = Drawing2D.InterpolationMode.HighQualityBicubic
-                        ' Draw the second image onto the result.
-                        gr.DrawImage(im1, New Point(0, 0))
+                        ' Draw the chart image onto the result.
+                        gr.DrawImage(imagenEjes, New Point(0, 0))
 
-                        ' Draw the first image onto the result.
-                        gr.DrawImage(im2, MapPicture.Location)
+                        ' Draw the map picture onto the result.
+                        gr.DrawImage(imagenMapa, MapPicture.Location)
 
                         ' Save the result.
                         gr.Save()
@@ -908,14 +908,14 @@ Public Class MapViewer
             ' is enabled, and it does nothing.
             If Factor Then
                 With RecuadroMapa
-                    Dim formula As New Coordenada
-                    formula.Longitud = .SuperiorIzquierda.Longitud - .InferiorDerecha.Longitud
-                    formula.Latitud = .SuperiorIzquierda.Latitud - .InferiorDerecha.Latitud
+                    Dim delta As New Coordenada
+                    delta.Longitud = .SuperiorIzquierda.Longitud - .InferiorDerecha.Longitud
+                    delta.Latitud = .SuperiorIzquierda.Latitud - .InferiorDerecha.Latitud
                     'ZoomIn << 0 < escalar < 1:
                     'ZoomOut << escalar > 1
-                    formula.Longitud = formula.Longitud * 0.01 * Factor
-                    formula.Latitud = formula.Latitud * 0.01 * Factor
-                    .VerticalZoom(formula)
+                    delta.Longitud = delta.Longitud * 0.01 * Factor
+                    delta.Latitud = delta.Latitud * 0.01 * Factor
+                    .VerticalZoom(delta)
                 End With
             End If
         End If
@@ -968,31 +968,31 @@ Public Class MapViewer
         Dim Factor As Integer = e.Delta / 120
         With RecuadroMapa
             If (Control.ModifierKeys And Keys.Shift) = Keys.Shift Then
-                Dim formula As New Coordenada
-                formula.Longitud = .SuperiorIzquierda.Longitud - .InferiorDerecha.Longitud
+                Dim delta As New Coordenada
+                delta.Longitud = .SuperiorIzquierda.Longitud - .InferiorDerecha.Longitud
                 ' Pans by 1% of the box width per notch. With the initial box, -99.3 - -99.1 =
                 ' -0.2 degrees, so the shift is -0.002 per notch.
-                formula.Longitud = formula.Longitud * 0.01 * Factor
-                .MoveSuperiorIzquierda(formula)
+                delta.Longitud = delta.Longitud * 0.01 * Factor
+                .MoveSuperiorIzquierda(delta)
                 ' Ends the pan so the map is reloaded and redrawn at the new position.
                 MoveMap = False
             ElseIf (Control.ModifierKeys And Keys.Control) = Keys.Control Then
-                Dim formula As New Coordenada
-                formula.Latitud = .SuperiorIzquierda.Latitud - .InferiorDerecha.Latitud
-                formula.Latitud = formula.Latitud * 0.01 * Factor
+                Dim delta As New Coordenada
+                delta.Latitud = .SuperiorIzquierda.Latitud - .InferiorDerecha.Latitud
+                delta.Latitud = delta.Latitud * 0.01 * Factor
 
-                .MoveSuperiorIzquierda(formula)
+                .MoveSuperiorIzquierda(delta)
                 MoveMap = False
 
             Else
-                Dim formula As New Coordenada
-                formula.Longitud = .SuperiorIzquierda.Longitud - .InferiorDerecha.Longitud
-                formula.Latitud = .SuperiorIzquierda.Latitud - .InferiorDerecha.Latitud
+                Dim delta As New Coordenada
+                delta.Longitud = .SuperiorIzquierda.Longitud - .InferiorDerecha.Longitud
+                delta.Latitud = .SuperiorIzquierda.Latitud - .InferiorDerecha.Latitud
                 'ZoomIn << 0 < escalar < 1:
                 'ZoomOut << escalar > 1
-                formula.Longitud = formula.Longitud * 0.01 * Factor
-                formula.Latitud = formula.Latitud * 0.01 * Factor
-                .VerticalZoom(formula)
+                delta.Longitud = delta.Longitud * 0.01 * Factor
+                delta.Latitud = delta.Latitud * 0.01 * Factor
+                .VerticalZoom(delta)
             End If
         End With
     End Sub
