@@ -182,16 +182,16 @@ Public Class MapViewer
         'retornaria un puntos que solo servirian para la linea principal 
         Dim factor As Coordenada = FactorCordenadaPixel()
 
-        Dim ello, esta As Double
+        Dim longitud, latitud As Double
         'como no necesito cambiar el punto solo usare la varible
         With RecuadroMapa
             ' Inverse of CoordenadaToPixel for the same factor, relative to the map box's top-left
             ' corner.
-            esta = (punto.Y * factor.Latitud) + .SuperiorIzquierda.Latitud
-            ello = (punto.X * factor.Longitud) + .SuperiorIzquierda.Longitud
+            latitud = (punto.Y * factor.Latitud) + .SuperiorIzquierda.Latitud
+            longitud = (punto.X * factor.Longitud) + .SuperiorIzquierda.Longitud
         End With
 
-        Return New Coordenada(esta, ello)
+        Return New Coordenada(latitud, longitud)
     End Function
     Private Function PixelToCoordenada(punto As Point, factor As Coordenada) As Coordenada
         '________________________
@@ -200,14 +200,14 @@ Public Class MapViewer
         'se calcularia las coordenadas en funcion del recuardo y
         'retornaria un puntos que solo servirian para la linea principal 
 
-        Dim ello, esta As Double
+        Dim longitud, latitud As Double
         'como no necesito cambiar el punto solo usare la varible
         With RecuadroMapa
-            esta = (punto.Y * factor.Latitud) + .SuperiorIzquierda.Latitud
-            ello = (punto.X * factor.Longitud) + .SuperiorIzquierda.Longitud
+            latitud = (punto.Y * factor.Latitud) + .SuperiorIzquierda.Latitud
+            longitud = (punto.X * factor.Longitud) + .SuperiorIzquierda.Longitud
         End With
 
-        Return New Coordenada(esta, ello)
+        Return New Coordenada(latitud, longitud)
     End Function
     Private Sub CruzEnCoord(punto As Coordenada)
         ' Marks the exact pixel of the coordinate with a small cross.
@@ -273,25 +273,25 @@ Public Class MapViewer
             CenterMap()
             'Elijo en este punto el MapAxis ya que este mantiene
             'Tamaños y proporciones (el MapPicture esta un poco "corrido"
-            Using im1 As New Bitmap(MapAxis.Width, MapAxis.Height)
+            Using imagenEjes As New Bitmap(MapAxis.Width, MapAxis.Height)
                 ' The chart sits at (0,0) in this control, so the picture's Location is also its
                 ' offset inside the chart bitmap. The picture is drawn second so it covers the
                 ' plot area.
-                MapAxis.DrawToBitmap(im1, MapAxis.ClientRectangle)
-                Using im2 As New Bitmap(MapPicture.Width, MapPicture.Height)
-                    MapPicture.DrawToBitmap(im2, MapPicture.ClientRectangle)
+                MapAxis.DrawToBitmap(imagenEjes, MapAxis.ClientRectangle)
+                Using imagenMapa As New Bitmap(MapPicture.Width, MapPicture.Height)
+                    MapPicture.DrawToBitmap(imagenMapa, MapPicture.ClientRectangle)
 
-                    im = New Bitmap(im1.Width, im1.Height)
+                    im = New Bitmap(imagenEjes.Width, imagenEjes.Height)
 
                     ' Make a Graphics object for the result Bitmap.
                     Using gr As Graphics = Graphics.FromImage(im)
                         'Un metodo medio raro...
                         gr.InterpolationMode = Drawing2D.InterpolationMode.HighQualityBicubic
-                        ' Draw the second image onto the result.
-                        gr.DrawImage(im1, New Point(0, 0))
+                        ' Draw the chart image onto the result.
+                        gr.DrawImage(imagenEjes, New Point(0, 0))
 
-                        ' Draw the first image onto the result.
-                        gr.DrawImage(im2, MapPicture.Location)
+                        ' Draw the map picture onto the result.
+                        gr.DrawImage(imagenMapa, MapPicture.Location)
 
                         ' Save the result.
                         gr.Save()
@@ -420,10 +420,10 @@ Public Class MapViewer
         Estado = New Area
         Estado.Selected = True
         ReDim _municipio(15)
-        For i0 As Integer = 0 To 15
-            _municipio(i0) = New Area
+        For i As Integer = 0 To 15
+            _municipio(i) = New Area
             ' Pads to two digits: index 0 gives "Area02.txt" and index 15 gives "Area17.txt".
-            _municipio(i0).DataFileName = "Area" & StrDup(2 - Len(CStr(i0 + 2)), "0") & CStr(i0 + 2) & ".txt"
+            _municipio(i).DataFileName = "Area" & StrDup(2 - Len(CStr(i + 2)), "0") & CStr(i + 2) & ".txt"
         Next
 
         _recuadro = New MapRecuadro
@@ -742,19 +742,19 @@ Public Class MapViewer
             Ref = CoordenadaToPixel(Estado.SupIzq.Latitud, Estado.SupIzq.Longitud)
         End If
         If ShowAllMunicipios Then
-            Dim p4, p5 As Integer
+            Dim primero, ultimo As Integer
 
             ' -1 means all 16 areas, indexes 0 to 15. Any other value loads and draws only that
             ' index.
             If elMunicipio = -1 Then
-                p4 = 0
-                p5 = UBound(_municipio)
+                primero = 0
+                ultimo = UBound(_municipio)
             Else
-                p4 = elMunicipio
-                p5 = p4
+                primero = elMunicipio
+                ultimo = primero
             End If
 
-            For i As Integer = p4 To p5
+            For i As Integer = primero To ultimo
                 With _municipio(i)
                     .Load_Image(AddressOf FactorCordenadaPixel, AddressOf CoordenadaToPixel, MapPicture.Size)
                     ' Without an Estado image the area image is still loaded, but it is not drawn
@@ -908,14 +908,14 @@ Public Class MapViewer
             ' is enabled, and it does nothing.
             If Factor Then
                 With RecuadroMapa
-                    Dim formula As New Coordenada
-                    formula.Longitud = .SuperiorIzquierda.Longitud - .InferiorDerecha.Longitud
-                    formula.Latitud = .SuperiorIzquierda.Latitud - .InferiorDerecha.Latitud
+                    Dim delta As New Coordenada
+                    delta.Longitud = .SuperiorIzquierda.Longitud - .InferiorDerecha.Longitud
+                    delta.Latitud = .SuperiorIzquierda.Latitud - .InferiorDerecha.Latitud
                     'ZoomIn << 0 < escalar < 1:
                     'ZoomOut << escalar > 1
-                    formula.Longitud = formula.Longitud * 0.01 * Factor
-                    formula.Latitud = formula.Latitud * 0.01 * Factor
-                    .VerticalZoom(formula)
+                    delta.Longitud = delta.Longitud * 0.01 * Factor
+                    delta.Latitud = delta.Latitud * 0.01 * Factor
+                    .VerticalZoom(delta)
                 End With
             End If
         End If
@@ -968,31 +968,31 @@ Public Class MapViewer
         Dim Factor As Integer = e.Delta / 120
         With RecuadroMapa
             If (Control.ModifierKeys And Keys.Shift) = Keys.Shift Then
-                Dim formula As New Coordenada
-                formula.Longitud = .SuperiorIzquierda.Longitud - .InferiorDerecha.Longitud
+                Dim delta As New Coordenada
+                delta.Longitud = .SuperiorIzquierda.Longitud - .InferiorDerecha.Longitud
                 ' Pans by 1% of the box width per notch. With the initial box, -99.3 - -99.1 =
                 ' -0.2 degrees, so the shift is -0.002 per notch.
-                formula.Longitud = formula.Longitud * 0.01 * Factor
-                .MoveSuperiorIzquierda(formula)
+                delta.Longitud = delta.Longitud * 0.01 * Factor
+                .MoveSuperiorIzquierda(delta)
                 ' Ends the pan so the map is reloaded and redrawn at the new position.
                 MoveMap = False
             ElseIf (Control.ModifierKeys And Keys.Control) = Keys.Control Then
-                Dim formula As New Coordenada
-                formula.Latitud = .SuperiorIzquierda.Latitud - .InferiorDerecha.Latitud
-                formula.Latitud = formula.Latitud * 0.01 * Factor
+                Dim delta As New Coordenada
+                delta.Latitud = .SuperiorIzquierda.Latitud - .InferiorDerecha.Latitud
+                delta.Latitud = delta.Latitud * 0.01 * Factor
 
-                .MoveSuperiorIzquierda(formula)
+                .MoveSuperiorIzquierda(delta)
                 MoveMap = False
 
             Else
-                Dim formula As New Coordenada
-                formula.Longitud = .SuperiorIzquierda.Longitud - .InferiorDerecha.Longitud
-                formula.Latitud = .SuperiorIzquierda.Latitud - .InferiorDerecha.Latitud
+                Dim delta As New Coordenada
+                delta.Longitud = .SuperiorIzquierda.Longitud - .InferiorDerecha.Longitud
+                delta.Latitud = .SuperiorIzquierda.Latitud - .InferiorDerecha.Latitud
                 'ZoomIn << 0 < escalar < 1:
                 'ZoomOut << escalar > 1
-                formula.Longitud = formula.Longitud * 0.01 * Factor
-                formula.Latitud = formula.Latitud * 0.01 * Factor
-                .VerticalZoom(formula)
+                delta.Longitud = delta.Longitud * 0.01 * Factor
+                delta.Latitud = delta.Latitud * 0.01 * Factor
+                .VerticalZoom(delta)
             End If
         End With
     End Sub
