@@ -3,7 +3,7 @@ Imports System.Net
 Imports System.Net.Sockets
 Imports Xunit
 
-' Address search (job 4): GMaps against the geocoding stand-in (stubs/Geocoder) on a free port.
+' Address search: GMaps against the geocoding stand-in (stubs/Geocoder) on a free port.
 Public Class GMapsTests
     Implements IDisposable
 

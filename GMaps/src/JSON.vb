@@ -381,9 +381,7 @@ Public Class JSON
         Return retorno
     End Function
     Private Shared Function CanBeArrayJSON(ByVal Texto As String, Optional ByRef returnRemain As String = Nothing) As String
-        Dim retorno As String = Nothing
-        retorno = InsideChar(Texto, "[", "]", returnRemain)
-        Return retorno
+        Return InsideChar(Texto, "[", "]", returnRemain)
     End Function
     Private Shared Function CanBeBoolJSON(ByVal Texto As String, Optional ByRef returnRemain As String = Nothing) As String
         Dim retorno As String = Nothing,
@@ -451,20 +449,16 @@ Public Class JSON
         Return retorno
     End Function
     Private Shared Function CanBeObjectJSON(ByVal Texto As String, Optional ByRef returnRemain As String = Nothing) As String
-        Dim retorno As String = Nothing
-        retorno = InsideChar(Texto, "{", "}", returnRemain)
-        Return retorno
+        Return InsideChar(Texto, "{", "}", returnRemain)
     End Function
     Private Shared Function CanBeTextJSON(ByVal Texto As String, Optional ByRef returnRemain As String = Nothing) As String
-        Dim retorno As String = Nothing
-        retorno = InsideChar(Texto, Chr(34), Chr(34), returnRemain)
-        Return retorno
+        Return InsideChar(Texto, Chr(34), Chr(34), returnRemain)
     End Function
     ''' <summary>
     ''' Items are read until the text is used up or an item fails, and items read before a failure
-    ''' are kept. AG is False only when no item was read.
+    ''' are kept. ok is False only when no item was read.
     ''' </summary>
-    Private Shared Function createsItemsJSON(ByVal insideJSONData As String, Optional ByRef AG As Boolean = False) As itemJSON()
+    Private Shared Function createsItemsJSON(ByVal insideJSONData As String, Optional ByRef ok As Boolean = False) As itemJSON()
         Dim x As Integer = -1,
             ret() As itemJSON = Nothing
         Do While insideJSONData <> Nothing
@@ -475,12 +469,12 @@ Public Class JSON
                 x -= 1
                 If x = -1 Then
                     ret = Nothing
-                    AG = False
+                    ok = False
                 Else
                     ReDim Preserve ret(x)
                 End If
             Else
-                AG = True
+                ok = True
             End If
         Loop
         Return ret
@@ -489,7 +483,7 @@ Public Class JSON
     ''' Example: "1,2" gives two vNumber values. An element that matches no form is kept as vNull
     ''' and ends the loop, because its remainder is cleared.
     ''' </summary>
-    Private Shared Function createsValueJSON(ByVal insideJSONData As String, Optional ByRef AG As Boolean = False) As valueJSON()
+    Private Shared Function createsValueJSON(ByVal insideJSONData As String, Optional ByRef ok As Boolean = False) As valueJSON()
         Dim x As Integer = -1,
             ret() As valueJSON = Nothing,
             returnRemain As String = Nothing,
@@ -505,12 +499,12 @@ Public Class JSON
                 x -= 1
                 If x = -1 Then
                     ret = Nothing
-                    AG = False
+                    ok = False
                 Else
                     ReDim Preserve ret(x)
                 End If
             Else
-                AG = True
+                ok = True
             End If
         Loop
         Return ret
