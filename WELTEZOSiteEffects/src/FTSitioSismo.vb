@@ -299,14 +299,14 @@
         Dim PI As IndexesAndWeights = PeriodIndexesAndWeights(Periodo)
         Dim AI As IndexesAndWeights = AccelerationIndexesAndWeights(Amax)
         'Ahora, hacemos las FT
-        Dim sttl1 As Double = Me.GetFTValue(iTipo, AI.I1, PI.I1) * AI.W1 * PI.W1
-        Dim sttl2 As Double = Me.GetFTValue(iTipo, AI.I1, PI.I2) * AI.W1 * PI.W2
-        Dim sttl3 As Double = Me.GetFTValue(iTipo, AI.I2, PI.I1) * AI.W2 * PI.W1
-        Dim sttl4 As Double = Me.GetFTValue(iTipo, AI.I2, PI.I2) * AI.W2 * PI.W2
+        Dim f11 As Double = Me.GetFTValue(iTipo, AI.I1, PI.I1) * AI.W1 * PI.W1
+        Dim f12 As Double = Me.GetFTValue(iTipo, AI.I1, PI.I2) * AI.W1 * PI.W2
+        Dim f21 As Double = Me.GetFTValue(iTipo, AI.I2, PI.I1) * AI.W2 * PI.W1
+        Dim f22 As Double = Me.GetFTValue(iTipo, AI.I2, PI.I2) * AI.W2 * PI.W2
 
         ' The four weights multiply out to (AI.W1 + AI.W2)(PI.W1 + PI.W2) = 1, so an FT
         ' constant at 1.2 returns 1.2.
-        Return sttl1 + sttl2 + sttl3 + sttl4
+        Return f11 + f12 + f21 + f22
 
     End Function
 

@@ -421,15 +421,15 @@ Public Class MallaEfectosSitioSismo
     Dim iNiveles As Integer
     Dim iPeriodos As Integer
     Dim br1 As BinaryReader
-    Dim Indice_p2 As IndexesAndWeights
+    Dim idP As IndexesAndWeights
     Dim element1, element2, newElement As Double
-    Dim mvarFTLeidas(,,) As Single
+    Dim ftLeidas(,,) As Single
 
     ' PeriodosDeseados is 1-based as well, and element 0 is ignored.
     nP = UBound(PeriodosDeseados)
 
     ' Lee todos los factores de transferencia y los guarda en la malla (ampliable por interpolación)
-    ReDim mvarFTLeidas(mvarNumTiposSismo, NumNiveles, NumPeriodos)
+    ReDim ftLeidas(mvarNumTiposSismo, NumNiveles, NumPeriodos)
 
     ' Crea un objeto de Efectos del sitio sensible al sismo
     SiteEffect = New FTSitioSismo(mvarNumTiposSismo, mvarNivelAcel, PeriodosDeseados)
@@ -464,7 +464,7 @@ Public Class MallaEfectosSitioSismo
 
       End Select
 
-      ' The factors come from the single nearest cell, while Ts at 371 is interpolated from
+      ' The factors come from the single nearest cell, while Ts (GetTs) is interpolated from
       ' neighbouring cells.
       idx = mvarPeriodoFundamental.SacaIndices(P, TipoInterpolacion.ZOrderNeighbor)
       ' Recorremos todas las mallas existentes
@@ -476,7 +476,7 @@ Public Class MallaEfectosSitioSismo
       For iTipo = 1 To mvarNumTiposSismo
         For iNiveles = 1 To NumNiveles
           For iPeriodos = 1 To NumPeriodos
-            mvarFTLeidas(iTipo, iNiveles, iPeriodos) = br1.ReadSingle
+            ftLeidas(iTipo, iNiveles, iPeriodos) = br1.ReadSingle
           Next
         Next
       Next
@@ -487,11 +487,11 @@ Public Class MallaEfectosSitioSismo
           For iPeriodos = 1 To nP
 
             ' The weights depend only on the desired period, not on type or level.
-            Indice_p2 = PeriodIndexesAndWeights(PeriodosDeseados(iPeriodos))
+            idP = PeriodIndexesAndWeights(PeriodosDeseados(iPeriodos))
 
-            element1 = mvarFTLeidas(iTipo, iNiveles, Indice_p2.I1)
-            element2 = mvarFTLeidas(iTipo, iNiveles, Indice_p2.I2)
-            newElement = element1 * Indice_p2.W1 + element2 * Indice_p2.W2
+            element1 = ftLeidas(iTipo, iNiveles, idP.I1)
+            element2 = ftLeidas(iTipo, iNiveles, idP.I2)
+            newElement = element1 * idP.W1 + element2 * idP.W2
             SiteEffect.SetFTValue(iTipo, iNiveles, iPeriodos, newElement)
           Next
         Next
@@ -520,14 +520,14 @@ Public Class MallaEfectosSitioSismo
     Dim iNiveles As Integer
     Dim iPeriodos As Integer
     Dim br1 As BinaryReader
-    Dim Indice_p2 As IndexesAndWeights
+    Dim idP As IndexesAndWeights
     Dim element1, element2, newElement As Double
-    Dim mvarFTLeidas(,,) As Single
+    Dim ftLeidas(,,) As Single
 
     nP = UBound(PeriodosDeseados)
 
     ' Lee todas las sigmas y las guarda en la malla (ampliable por interpolación)
-    ReDim mvarFTLeidas(mvarNumTiposSismo, NumNiveles, NumPeriodos)
+    ReDim ftLeidas(mvarNumTiposSismo, NumNiveles, NumPeriodos)
 
     ' Crea un objeto de Efectos del sitio sensible al sismo
     SiteEffect = New FTSitioSismo(mvarNumTiposSismo, mvarNivelAcel, PeriodosDeseados)
@@ -567,7 +567,7 @@ Public Class MallaEfectosSitioSismo
       For iTipo = 1 To mvarNumTiposSismo
         For iNiveles = 1 To NumNiveles
           For iPeriodos = 1 To NumPeriodos
-            mvarFTLeidas(iTipo, iNiveles, iPeriodos) = br1.ReadSingle
+            ftLeidas(iTipo, iNiveles, iPeriodos) = br1.ReadSingle
           Next
         Next
       Next
@@ -577,11 +577,11 @@ Public Class MallaEfectosSitioSismo
         For iNiveles = 1 To NumNiveles
           For iPeriodos = 1 To nP
 
-            Indice_p2 = PeriodIndexesAndWeights(PeriodosDeseados(iPeriodos))
+            idP = PeriodIndexesAndWeights(PeriodosDeseados(iPeriodos))
 
-            element1 = mvarFTLeidas(iTipo, iNiveles, Indice_p2.I1)
-            element2 = mvarFTLeidas(iTipo, iNiveles, Indice_p2.I2)
-            newElement = element1 * Indice_p2.W1 + element2 * Indice_p2.W2
+            element1 = ftLeidas(iTipo, iNiveles, idP.I1)
+            element2 = ftLeidas(iTipo, iNiveles, idP.I2)
+            newElement = element1 * idP.W1 + element2 * idP.W2
             SiteEffect.SetFTValue(iTipo, iNiveles, iPeriodos, newElement)
           Next
         Next
@@ -607,7 +607,7 @@ Public Class MallaEfectosSitioSismo
                         ByVal iTipo As Integer, ByVal iNivel As Integer, ByVal iPeriodo As Integer) As Single
     Dim ts As Double
     ' Calculamos antes si el sitio está fuera o dentro del contorno de la malla
-    ts = CDbl(mvarPeriodoFundamental.GetZ(Ix, Jy))
+    ts = mvarPeriodoFundamental.GetZ(Ix, Jy)
 
     ' Si el sitio está fuera del contorno, la FT pasa a ser 1.0
     If ts <= 0.0# Then Return 1.0!
@@ -654,7 +654,7 @@ Public Class MallaEfectosSitioSismo
 
     ' The header test is not enough here. Cells inside the grid extent with Ts <= 0 also get a
     ' unit spectrum.
-    If CDbl(mvarPeriodoFundamental.GetZ(idx.X, idx.Y)) <= 0.0# Then
+    If mvarPeriodoFundamental.GetZ(idx.X, idx.Y) <= 0.0# Then
       ' Si el sitio está fuera del contorno, el espectro de FT es un espectro unitario
       For i = 1 To NumPeriodos
         myFT(i) = 1.0#
@@ -705,7 +705,7 @@ Public Class MallaEfectosSitioSismo
       For iy = 1 To res.Ny
 
         ' Sólo ejecuta los cálculos si el punto está dentro del contorno
-        isTs = CDbl(mvarPeriodoFundamental.GetZ(ix, iy))
+        isTs = mvarPeriodoFundamental.GetZ(ix, iy)
 
         ' Cells whose Ts is not positive get a factor of 1.
         If isTs > 0.0# Then
