@@ -142,8 +142,7 @@ Public Class LoadAssemblies
     Private Function RetriveAssembleName(ByVal assmbName As String) As String
         Dim commaIndex As Integer = assmbName.IndexOf(",")
         If commaIndex < 0 Then Return assmbName
-        Dim aa As String = assmbName.Substring(0, commaIndex)
-        Return aa
+        Return assmbName.Substring(0, commaIndex)
     End Function
     '-----------------------------------------------------------------------------------------------------------
     Public Sub Terminate()
@@ -164,7 +163,7 @@ Public Class LoadAssemblies
             Try
                 ' The instance is discarded; creating it only proves the referenced assembly
                 ' resolves.
-                Dim ss As New SASID_A.SASID_A
+                Dim mainForm As New SASID_A.SASID_A
                 Res = True
             Catch ex As Exception
                 Res = False

@@ -15,20 +15,20 @@ Module Opener
 
     Public Function GetOpenerVersion() As String
         Dim ver As String = Nothing
-        Dim aa As Assembly = Nothing
-        Dim a() As Assembly = System.Threading.Thread.GetDomain().GetAssemblies()
+        Dim found As Assembly = Nothing
+        Dim loaded() As Assembly = System.Threading.Thread.GetDomain().GetAssemblies()
         Dim i As Integer
 
-        For i = 0 To a.Length - 1
+        For i = 0 To loaded.Length - 1
             ' The match is exact and case-sensitive; Nothing is returned if that assembly is not
             ' loaded yet.
-            If String.Compare(a(i).GetName().Name, "SASID A") = 0 Then
-                aa = a(i)
+            If String.Compare(loaded(i).GetName().Name, "SASID A") = 0 Then
+                found = loaded(i)
             End If
         Next
 
-        If Not aa Is Nothing Then
-            ver = aa.GetName.Version.ToString
+        If Not found Is Nothing Then
+            ver = found.GetName.Version.ToString
         End If
 
         Return ver

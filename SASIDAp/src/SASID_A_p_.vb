@@ -1,5 +1,3 @@
-Imports SASID.LoadAssemblies
-
 Partial Module SASID_A_p
     Private WithEvents BkWk As System.ComponentModel.BackgroundWorker
     Private WithEvents splash As sp_SASID
