@@ -141,9 +141,9 @@ Public Class ParametrosEspectro
 
         ParamOut.Ta = Temp
 
-        Dim Temp2 As Double = Temp
+        Dim Tb As Double = Temp
         If corregido Then
-            Temp2 = CoefTb2013(Ts)
+            Tb = CoefTb2013(Ts)
         End If
 
         Dim difR As Double = -0.1, difR2 As Double = 0.1
@@ -154,24 +154,24 @@ Public Class ParametrosEspectro
 
             ' R = 30 / Sd(C, Tb), clamped to [0, 1.5]. Example: C = 1000 and Tb = 1.35 give Sd ≈
             ' 46.2 and R ≈ 0.65.
-            Dtemp = Math.Pow(Temp2, 2) * ParamOut.C / ((2 * Math.PI) ^ 2)
+            Dtemp = Math.Pow(Tb, 2) * ParamOut.C / ((2 * Math.PI) ^ 2)
 
             ParamOut.R = 30 / Dtemp
             If ParamOut.R > RmaxR2GC Then ParamOut.R = RmaxR2GC
             If ParamOut.R < RminR2GC Then ParamOut.R = RminR2GC
 
-            Dim Ttemp2 As Double = Espectro.X(Espectro.NumPuntos)
+            Dim T As Double = Espectro.X(Espectro.NumPuntos)
             Dim i As Integer = Espectro.NumPuntos
             ' Descending-branch test, walking from the last point down to Tb. The curve C·r·(R +
             ' (1 − R)·r), with r = (Tb/T)², equals C at Tb. It must not fall more than 10% below
             ' the spectrum read at 0.9·T.
-            Do While Ttemp2 > Temp2
-                Ttemp2 = Espectro.X(i)
+            Do While T > Tb
+                T = Espectro.X(i)
 
-                Dim dTest As Double = Ttemp2 * (1 - difR2)
+                Dim dTest As Double = T * (1 - difR2)
                 Dim Sa As Double = Espectro.To_GetY(dTest)
 
-                Dim r As Double = (Temp2 / Ttemp2) ^ 2
+                Dim r As Double = (Tb / T) ^ 2
                 Dim Sa2 As Double = ParamOut.C * r * (ParamOut.R + (1 - ParamOut.R) * r)
 
                 Dim pdif As Double = (Sa2 - Sa) / Sa
@@ -186,11 +186,11 @@ Public Class ParametrosEspectro
                 Exit Do
             Else
                 ' On failure Tb grows by about 2% and R is recomputed on the next pass.
-                Temp2 /= 0.98
+                Tb /= 0.98
             End If
         Loop
 
-        ParamOut.Tb = Temp2
+        ParamOut.Tb = Tb
         Temp = CoefTa2013(Ts)
 
         Return ParamOut
@@ -211,7 +211,7 @@ Public Class ParametrosEspectro
         Dim A0infty As Double = 350
 
         Dim Temp As Double = 0
-        Dim hays As Boolean
+        Dim cumple As Boolean
 
         Temp = Math.Min(Espectro.Ordenadas(1), A0infty)
         ' Temp keeps the value without the floor, so the peak search counts only ordinates above
@@ -266,7 +266,7 @@ Public Class ParametrosEspectro
         dif = -0.2
 
         Do
-            hays = True
+            cumple = True
 
             Dim r As Integer = 1
             Dim posi As Double = 0
@@ -278,14 +278,14 @@ Public Class ParametrosEspectro
                     Dtemp = diferencia(Espectro.Y(r), Dtemp)
 
                     If Dtemp < dif Then
-                        hays = False
+                        cumple = False
                         Exit Do
                     End If
                 End If
                 r += 1
             Loop
 
-            If hays Then
+            If cumple Then
                 Exit Do
             Else
                 Ta *= 0.98
@@ -295,59 +295,57 @@ Public Class ParametrosEspectro
 
         ParamOut.Ta = Ta
 
-        Dim Temp2 As Double
+        Dim Tb As Double
         If corregido Then
-            Temp2 = CoefTb2013(Ts)
+            Tb = CoefTb2013(Ts)
         Else
             ' Without corregido, the descending search starts at the fitted Ta.
-            Temp2 = Ta
+            Tb = Ta
         End If
 
         Dim difR As Double = -0.1, difR2 As Double = 0.1
 
         Do
-            hays = True
-            Dim Dtemp As Double = 30 / calcula_desplazamiento(ParamOut.C, Temp2)
+            cumple = True
+            Dim Dtemp As Double = 30 / calcula_desplazamiento(ParamOut.C, Tb)
 
             Dtemp = Math.Min(Dtemp, RmaxR2GC)
             Dtemp = Math.Max(Dtemp, RminR2GC)
             ParamOut.R = Dtemp
 
-            Dim Ttemp2 As Double = Espectro.X(Espectro.NumPuntos)
+            Dim T As Double = Espectro.X(Espectro.NumPuntos)
             Dim i As Integer = Espectro.NumPuntos
-            Do While Ttemp2 > Temp2
-                Ttemp2 = Espectro.X(i)
+            Do While T > Tb
+                T = Espectro.X(i)
 
-                Dim dTest As Double = Ttemp2 * (1 - difR2)
+                Dim dTest As Double = T * (1 - difR2)
                 Dim Sa As Double = Espectro.To_GetY(dTest)
 
 
-                Dim r As Double = (Temp2 / Ttemp2) ^ 2
+                Dim r As Double = (Tb / T) ^ 2
 
                 Dim Sa2 As Double = ParamOut.C * r * (ParamOut.R + (1 - ParamOut.R) * r)
                 dTest = diferencia(Sa, Sa2)
                 If dTest < difR Then
-                    hays = False
+                    cumple = False
                     Exit Do
                 End If
                 i -= 1
             Loop
 
-            If hays Then
+            If cumple Then
                 Exit Do
             Else
-                Temp2 /= 0.98
+                Tb /= 0.98
             End If
         Loop
 
-        ParamOut.Tb = Temp2
+        ParamOut.Tb = Tb
 
         Return ParamOut
     End Function
     Private Shared Function calcula_desplazamiento(ByVal Sa As Double, T As Double) As Double
-        Dim desp As Double = 0
-        desp = Sa * (T ^ 2 / (2 * Math.PI) ^ 2)
-        Return desp
+        Return Sa * (T ^ 2 / (2 * Math.PI) ^ 2)
     End Function
     ''' <summary>
     ''' Relative gap of compardo against real; it is negative when compardo lies below real.
