@@ -117,8 +117,7 @@ Public Class Esp
             words = s.Split(separators, StringSplitOptions.RemoveEmptyEntries)
             T(i) = Convert.ToDouble(words(0))
             A(i) = Convert.ToDouble(words(1))
-            If i <> 1 Then
-            Else
+            If i = 1 Then
                 T(i) = 0.0
             End If
         Next
@@ -577,7 +576,6 @@ Public Class Esp
                 PInA = Math.Min(iEpoca, PInA)
             Next
 
-            Dim Envolvente_V2 As ParametrosEspectro = EnvolventeV2(espectros, 0.0)
             returnVal = EnvolventeV2(espectros, 0.0)
 
         Else
@@ -661,8 +659,8 @@ Public Class Esp
 
         For iSite As Integer = 0 To pindex - 1
             Dim siteEspectros As Curva() = New Curva(pcount) {}
-            For iEstacion As Integer = 0 To pcount
-                siteEspectros(iEstacion) = espectros(iSite, iEstacion)
+            For iEpoca As Integer = 0 To pcount
+                siteEspectros(iEpoca) = espectros(iSite, iEpoca)
             Next
             returnVal(iSite) = EnvolventeV2(siteEspectros, 0.0)
         Next
@@ -736,7 +734,7 @@ Public Class Malla_EfectoSismo
             For iSite = 0 To numSites - 1
                 Dim indexX_Y As Point = Me.PeriodoFundamental.SacaIndices(sites(iSite), TipoInterpolacion.Lineal)
 
-                If Convert.ToDouble(Me.PeriodoFundamental.GetZ(indexX_Y.X, indexX_Y.Y)) <= 0 Then
+                If Me.PeriodoFundamental.GetZ(indexX_Y.X, indexX_Y.Y) <= 0 Then
                     'no spectrum
                     For iPer As Integer = 1 To NumPeriodos
                         ' Sites with no fundamental period get an amplification of 1 at every
