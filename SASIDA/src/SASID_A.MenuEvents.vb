@@ -300,7 +300,7 @@ Partial Public Class SASID_A
     End Sub
 
     Private Sub SS_Mapa_Layout(sender As Object, e As LayoutEventArgs) Handles SS_Mapa.Layout
-        Change_SS_Lb_Doomy_Size()
+        Change_TSS_Lb_Doomy_Size()
     End Sub
 
     Private Sub Txt_Latitud_TextChanged(sender As Object, e As EventArgs) Handles Txt_Latitud.TextChanged

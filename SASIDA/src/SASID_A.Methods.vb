@@ -112,7 +112,7 @@ Partial Public Class SASID_A
         '
         ComparativeGraphVisibility(flagChanged, Flag, nEspectrum)
         '
-        If nEspectrum = 2 Or nEspectrum = 0 Then
+        If nEspectrum = Espectro.tipoEspectro.ElasticoSinModificar Or nEspectrum = Espectro.tipoEspectro.DeDiseño Then
             '
             If Not Flag Then v_NTC_04 = Nothing
             '
@@ -140,9 +140,7 @@ Partial Public Class SASID_A
             '
             With Tmp_ChartList(i)
                 '
-                Dim actual_Spec As Espectro.tipoEspectro = nEspectrum
-                '
-                Select Case actual_Spec
+                Select Case nEspectrum
                     '
                     Case Espectro.tipoEspectro.DeDiseño
                         '
@@ -190,9 +188,9 @@ Partial Public Class SASID_A
             '
             For Idx_FlowLay As Integer = 0 To .Controls.Count - 1
                 '
-                Dim FirstFlow_AsControlStructure As Control = .Controls(Idx_FlowLay)
+                Dim FlowControl As Control = .Controls(Idx_FlowLay)
                 '
-                If FirstFlow_AsControlStructure.Name = "MyFlow_" & Idx_MyFlow Then
+                If FlowControl.Name = "MyFlow_" & Idx_MyFlow Then
                     '
                     Dim FlowWidth As Integer
                     Dim FlowBreak As Boolean
@@ -247,7 +245,7 @@ Partial Public Class SASID_A
                         '
                     End If
                     '
-                    FirstFlow_AsControlStructure.Width = FlowWidth
+                    FlowControl.Width = FlowWidth
                     ' Idx_MyFlow advances only when a spacer matches, so the spacers must sit in
                     ' Flow_01 in numeric order MyFlow_0, MyFlow_1 and so on. A missing or
                     ' out-of-order number leaves every later spacer unsized.
@@ -268,10 +266,10 @@ Partial Public Class SASID_A
     ''' left 300 and right 200 give 300. When both sides together exceed the width, only the left
     ''' side is subtracted: left 500 and right 400 give 800 - 500 = 300.
     ''' </summary>
-    Private Sub Change_SS_Lb_Doomy_Size()
+    Private Sub Change_TSS_Lb_Doomy_Size()
         '
         Dim RightSide As Integer, LeftSide As Integer
-        Dim TmpState As Boolean
+        Dim IsRightSide As Boolean
         Dim FullWidth As Integer
         '
         With Me.SS_Mapa
@@ -279,7 +277,7 @@ Partial Public Class SASID_A
             FullWidth = .DisplayRectangle.Width
             ' True while the walk is still right of TSS_Lb_Doomy; it turns False on reaching the
             ' label.
-            TmpState = True
+            IsRightSide = True
             '
             For Idx_Doomy As Integer = Me.SS_Mapa.Items.Count - 1 To 0 Step -1
                 '
@@ -287,7 +285,7 @@ Partial Public Class SASID_A
                     '
                     If .Name <> Me.TSS_Lb_Doomy.Name Then
                         '
-                        If TmpState Then
+                        If IsRightSide Then
                             '
                             RightSide += (.Width + .Margin.Horizontal + .Padding.Horizontal)
                             '
@@ -299,7 +297,7 @@ Partial Public Class SASID_A
                         '
                     Else
                         '
-                        TmpState = False
+                        IsRightSide = False
                         '
                     End If
                 End With
@@ -346,7 +344,7 @@ Partial Public Class SASID_A
     Private Sub DataGView_Right_ContextMenu(DView As DataGridView, Here As Point)
         '
         Dim TmpContextMenu As New ContextMenuStrip
-        Dim TmpConxtxMenuItms(0) As ToolStripItem
+        Dim TmpContextMenuItems(0) As ToolStripItem
         Dim Seleccion As DataGridViewCell() = DView.SelectedCells.Cast(Of DataGridViewCell)().ToArray()
         '
         Me.BeginInvoke(Sub()
@@ -356,9 +354,9 @@ Partial Public Class SASID_A
         '
         With TmpContextMenu.Items
             '
-            TmpConxtxMenuItms(0) = .Add("Copiar")
+            TmpContextMenuItems(0) = .Add("Copiar")
             '
-            With TmpConxtxMenuItms(0)
+            With TmpContextMenuItems(0)
                 .Tag = DView
                 AddHandler .Click, AddressOf DataGView_MenuChoice
             End With
@@ -504,9 +502,9 @@ Partial Public Class SASID_A
             '
             out_espProp = New Export.ParamSismicos
             '
-            For iI As Integer = 2 To 7
+            For iRow As Integer = 2 To 7
                 '
-                out_espProp.Add(.Item(0, iI).Value, .Item(1, iI).Value, Nothing)
+                out_espProp.Add(.Item(0, iRow).Value, .Item(1, iRow).Value, Nothing)
                 '
             Next
             '
@@ -541,7 +539,6 @@ Partial Public Class SASID_A
             '
             Call RetriveExportData(FactoresPropios, lat, lng, ExportData, ImageMapAndChart, mallaCode, dirSel)
             '
-            Dim GraficaActual As Chart = Graf_1
             ' Series 0 is exported for DeDiseño, series 1 for ElasticoSinModificar and
             ' series 2 for PeligroUniforme.
             Dim indexEsp As Integer = 0
@@ -556,7 +553,7 @@ Partial Public Class SASID_A
                     indexEsp = 1
             End Select
             '
-            With GraficaActual.Series(indexEsp)
+            With Graf_1.Series(indexEsp)
                 '
                 formatoDato = StyleMng.Number.DataFormat
                 '
