@@ -11,33 +11,33 @@ Partial Public Class SASID_A
         Dim col_idx As Integer = -1
         Dim row() As String = Nothing
         Dim formatNumber As String = StyleMng.Number.DataFormat
-        Dim vis_0 As Boolean = Panel_Space.Visible
-        Dim count01, count02 As Integer
+        Dim found As Boolean = Panel_Space.Visible
+        Dim iSerie, iPunto As Integer
 
         If Panel_Space.Visible Then
             With Graf_1.Series
-                For count01 = 0 To .Count - 1
-                    With .Item(count01)
+                For iSerie = 0 To .Count - 1
+                    With .Item(iSerie)
                         If .Enabled Then
                             ' The match is by legend text, so legend texts of enabled series must
                             ' differ; with duplicates the last matching series wins. With no match
                             ' col_idx stays -1 and the table is left empty.
                             If CBox_EligeEsp.SelectedItem.ToString = .LegendText Then
-                                col_idx = count01
+                                col_idx = iSerie
                             End If
                         End If
                     End With
                 Next
             End With
         End If
-        vis_0 = col_idx > -1
+        found = col_idx > -1
         With DataView_3
             .Rows.Clear()
-            If vis_0 Then
+            If found Then
                 With Graf_1.Series.Item(col_idx)
                     ReDim row(1)
-                    For count02 = 0 To .Points.Count - 1
-                        With .Points(count02)
+                    For iPunto = 0 To .Points.Count - 1
+                        With .Points(iPunto)
                             row(0) = String.Format(formatNumber, Math.Round(.XValue, StyleMng.Number.DataRound))
                             row(1) = String.Format(formatNumber, Math.Round(.YValues(0), StyleMng.Number.DataRound))
                         End With
@@ -51,7 +51,7 @@ Partial Public Class SASID_A
     End Sub
     Private Sub Prepare_CBoxEligeEsp()
         Dim CommonCount, col_sel As Integer
-        Dim vis_0 As Boolean
+        Dim ok As Boolean
         Dim VectText() As String = Nothing
         Dim theSelected As String = Nothing
         Dim col_count As Integer
@@ -69,9 +69,9 @@ Partial Public Class SASID_A
             Next
             ' CommonCount is the last index, so this needs at least two enabled series; with one
             ' or none the chooser keeps its previous items and the table is not refreshed.
-            vis_0 = CommonCount > 0
+            ok = CommonCount > 0
         End With
-        If Not vis_0 Then Exit Sub
+        If Not ok Then Exit Sub
         With CBox_EligeEsp
             col_sel = .SelectedIndex
             If col_sel >= 0 Then
@@ -82,15 +82,15 @@ Partial Public Class SASID_A
             ' The previous choice is found again by its text. If that series is now disabled, for
             ' example the uniform-hazard series, the first item is selected instead.
             If col_sel >= 0 Then
-                vis_0 = False
+                ok = False
                 For col_count = 0 To .Items.Count - 1
                     If .Items.Item(col_count).ToString = theSelected Then
                         .SelectedIndex = col_count
-                        vis_0 = True
+                        ok = True
                         Exit For
                     End If
                 Next
-                If Not vis_0 Then .SelectedIndex = 0
+                If Not ok Then .SelectedIndex = 0
             Else
                 .SelectedIndex = 0
             End If
@@ -100,7 +100,7 @@ Partial Public Class SASID_A
     Private Function JoinToImage(ByRef image01 As System.Drawing.Bitmap,
                                  ByRef image02 As System.Drawing.Bitmap,
                                  ByVal space_cm As Single) As System.Drawing.Bitmap
-        Dim PX_1, PX_2, PX_Full, PX_Max, PY_01, PY_02 As Integer
+        Dim PX_1, PX_2, PX_Full, PY_Full, PY_01, PY_02 As Integer
         Dim space_PX As Integer
         PY_01 = image01.Height
         PY_02 = image02.Height
@@ -124,16 +124,16 @@ Partial Public Class SASID_A
         PX_Full = PX_1 + PX_2 + space_PX
 
         ' After scaling, both images share the taller height, so that height is the canvas height.
-        PX_Max = Math.Max(image01.Height, image02.Height)
+        PY_Full = Math.Max(image01.Height, image02.Height)
 
-        Dim nBitM As New Bitmap(PX_Full, PX_Max)
+        Dim nBitM As New Bitmap(PX_Full, PY_Full)
 
         Using grafImg As Graphics = Graphics.FromImage(nBitM)
             ' Mono gives a new Bitmap 0 dpi (GDI+ gives the screen's); the PDF sizes the image by it.
             nBitM.SetResolution(grafImg.DpiX, grafImg.DpiY)
 
             grafImg.InterpolationMode = Drawing2D.InterpolationMode.HighQualityBicubic
-            grafImg.FillRectangle(Brushes.White, 0, 0, PX_Full, PX_Max)
+            grafImg.FillRectangle(Brushes.White, 0, 0, PX_Full, PY_Full)
             grafImg.DrawImage(image01, 0, 0, PX_1, PY_01)
             grafImg.DrawImage(image02, PX_1 + space_PX, 0, PX_2, PY_02)
 
@@ -199,35 +199,35 @@ Partial Public Class SASID_A
         End With
         CMalla_4 = New Mallas(Mallas.Malla.m_1985, Mallas.Malla._Infinito)
 
-        Dim points() As String = Nothing
+        Dim textos() As String = Nothing
         'Grupo------------------------------------------------
-        points = New String(2) {"B", "A1", "A2"}
-        CBox_Grupo_4.Items.AddRange(points)
+        textos = New String(2) {"B", "A1", "A2"}
+        CBox_Grupo_4.Items.AddRange(textos)
         CBox_Grupo_4.SelectedIndex = 0
         'Regularidad------------------------------------------
-        points = New String(2) {"1.0", "0.8", "0.7"}
-        CBox_Irreg_4.Items.AddRange(points)
+        textos = New String(2) {"1.0", "0.8", "0.7"}
+        CBox_Irreg_4.Items.AddRange(textos)
         CBox_Irreg_4.SelectedIndex = 0
         'Factor comportamiento------------------------------------------
-        points = New String(4) {"1.0", "1.5", "2.0", "3.0", "4.0"}
-        CBox_Q_4.Items.AddRange(points)
+        textos = New String(4) {"1.0", "1.5", "2.0", "3.0", "4.0"}
+        CBox_Q_4.Items.AddRange(textos)
         CBox_Q_4.SelectedIndex = 0
         'k1=x1/x-----------------------------------------------
-        points = New String(2) {"0.8", "1.0", "1.25"}
-        CBox_k1_4.Items.AddRange(points)
+        textos = New String(2) {"0.8", "1.0", "1.25"}
+        CBox_k1_4.Items.AddRange(textos)
         ' k1 starts at index 1, which is 1.0; the other combo boxes start at their first item.
         CBox_k1_4.SelectedIndex = 1
 
         'Espectros para gráfica
-        points = New String(2) {"E. Diseño 2017", "E. Elástico 2017", "E. Peligro Uniforme 2017"}
+        textos = New String(2) {"E. Diseño 2017", "E. Elástico 2017", "E. Peligro Uniforme 2017"}
         Dim count_0, limite As Integer
         With Graf_1.Series
-            limite = UBound(points)
+            limite = UBound(textos)
             For count_0 = 0 To limite
                 ' Legend texts go only to series that exist, so a chart with fewer series gets
                 ' fewer labels and no index error.
                 If count_0 > .Count - 1 Then Exit For
-                .Item(count_0).LegendText = points(count_0)
+                .Item(count_0).LegendText = textos(count_0)
             Next
         End With
 
@@ -292,8 +292,8 @@ Partial Public Class SASID_A
                 ' Coordenada takes the Y value first, then X, for both corners of the grid.
                 Dim ci As New Coordenada(.Ylo, .Xlo)
                 Dim cf As New Coordenada(.Yhi, .Xhi)
-                Dim ealt As New Calcula_Espectros
-                CDMX_MapV.SetIsoLineas(StyleMng.CDMX.LomasNombre, ci, cf, .deltaX, .deltaY, ealt.CalculaLomas(NorvaDex, CMalla_4.MatrizSelectedMallas()), StyleMng.CDMX.Lomas_Color, StyleMng.CDMX.TransLago_Color, True)
+                Dim CalcESP As New Calcula_Espectros
+                CDMX_MapV.SetIsoLineas(StyleMng.CDMX.LomasNombre, ci, cf, .deltaX, .deltaY, CalcESP.CalculaLomas(NorvaDex, CMalla_4.MatrizSelectedMallas()), StyleMng.CDMX.Lomas_Color, StyleMng.CDMX.TransLago_Color, True)
             End With
 
         End Using
@@ -330,12 +330,12 @@ Partial Public Class SASID_A
 
     End Sub
     Private Function TextoAPorcentaje(Texto As String) As Double
-        Dim tmp() As String
+        Dim partes() As String
         Try
-            tmp = Split(Texto, " ")
+            partes = Split(Texto, " ")
             ' Only the first space-separated token is read, so "25 %" gives 25. CDbl uses the
             ' current culture, and any text that does not parse gives 0.
-            TextoAPorcentaje = CDbl(tmp(0))
+            TextoAPorcentaje = CDbl(partes(0))
         Catch ex As Exception
             TextoAPorcentaje = 0.0
         End Try
