@@ -207,13 +207,13 @@ Partial Public Class SASID_A
     End Sub
 
     Private Sub Tsm_02_Com_04ApA_Click(sender As Object, e As EventArgs) Handles Tsm_02_Com_04ApA.Click
-        ' The first argument is the item's Checked state when Click is handled. The mode is 1
-        ' here, 2 for zones, and 0 for none and all.
-        AllowComparativa(Tsm_02_Com_04ApA.Checked, 1, True)
+        ' The first argument is the item's Checked state when Click is handled. The mode is
+        ' PeligroUniforme here, ElasticoSinModificar for zones, and DeDiseño for none and all.
+        AllowComparativa(Tsm_02_Com_04ApA.Checked, Espectro.tipoEspectro.PeligroUniforme, True)
     End Sub
 
     Private Sub Tsm_02_Com_04Zona_Click(sender As Object, e As EventArgs) Handles Tsm_02_Com_04Zona.Click
-        AllowComparativa(Tsm_02_Com_04Zona.Checked, 2, True)
+        AllowComparativa(Tsm_02_Com_04Zona.Checked, Espectro.tipoEspectro.ElasticoSinModificar, True)
     End Sub
 
     Private Sub Tsm_02_Com_Nada_Click(sender As Object, e As EventArgs) Handles Tsm_02_Com_Nada.Click
@@ -221,13 +221,13 @@ Partial Public Class SASID_A
         ' shown.
         Tsm_02_Com_04ApA.Checked = False
         Tsm_02_Com_04Zona.Checked = False
-        AllowComparativa(False, 0, True)
+        AllowComparativa(False, Espectro.tipoEspectro.DeDiseño, True)
     End Sub
 
     Private Sub Tsm_02_Com_Todo_Click(sender As Object, e As EventArgs) Handles Tsm_02_Com_Todo.Click
         Tsm_02_Com_04ApA.Checked = True
         Tsm_02_Com_04Zona.Checked = True
-        AllowComparativa(True, 0, True)
+        AllowComparativa(True, Espectro.tipoEspectro.DeDiseño, True)
     End Sub
 
     Private Sub Tsm_03_MostrarMuni_Click(sender As Object, e As EventArgs) Handles Tsm_03_MostrarMuni.Click

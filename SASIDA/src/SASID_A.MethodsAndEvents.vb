@@ -411,7 +411,7 @@ Partial Public Class SASID_A
         CB_CoordMoreLess_Click(sender, e)
 
         AllowAdvanceOptions(sp_SASID_A.Dev)
-        AllowComparativa(False, 0, False)
+        AllowComparativa(False, Espectro.tipoEspectro.DeDiseño, False)
         ' NorvaDex is built after Prepare_EspectMenu because CargaForma takes CMalla_4's selection,
         ' and that method creates CMalla_4.
         NorvaDex = New NorvaDex.Esp
