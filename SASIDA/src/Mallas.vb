@@ -18,7 +18,7 @@ Public Class Mallas
         Net_Ini = IniIndex
         If FinIndex >= IniIndex Then
             Net_Fin = FinIndex
-        Else ' Net_Fin < A_Net_Ini 
+        Else ' FinIndex < IniIndex
             Net_Fin = Malla._Infinito
         End If
 
@@ -63,13 +63,13 @@ Public Class Mallas
     ''' m_2030 gives "7DA7EE", and m_2050 to m_1985 gives "802834ZZZ".
     ''' </summary>
     Public Function SelectedMallasCode() As String
-        Dim Matrix_1_0 As Boolean() = MatrizSelectedMallas()
+        Dim Seleccion As Boolean() = MatrizSelectedMallas()
         Dim Indice As Integer
 
         Dim Max_Index As Integer
         'la siguiente linea se ha modificado para evitar el error unhandle
         Try
-            Max_Index = Matrix_1_0.Length - 1
+            Max_Index = Seleccion.Length - 1
         Catch
             Max_Index = -1
         End Try
@@ -79,7 +79,7 @@ Public Class Mallas
         ' string.
         SelectedMallasCode = Nothing
         For Indice = 0 To Max_Index
-            If Matrix_1_0(Indice) Then
+            If Seleccion(Indice) Then
                 SelectedMallasCode &= MallaHexCode(Indice)
             End If
         Next

@@ -37,14 +37,14 @@ Friend Module Op_File
 
         If Check = -1 Then
             Dim Chars() As Char = System.IO.Path.GetInvalidFileNameChars
-            Dim InStr As Integer
+            Dim Pos As Integer
             For Each myChar As Char In Chars
-                InStr = Strings.InStr(file, myChar, CompareMethod.Binary)
-                If InStr > 0 Then
+                Pos = Strings.InStr(file, myChar, CompareMethod.Binary)
+                If Pos > 0 Then
                     If Check < 0 Then
-                        Check = InStr
+                        Check = Pos
                     Else
-                        Check = Math.Min(Check, InStr)
+                        Check = Math.Min(Check, Pos)
                     End If
                 End If
             Next
@@ -64,14 +64,14 @@ Friend Module Op_File
 
         If Check = -1 Then
             Dim Chars() As Char = System.IO.Path.GetInvalidPathChars
-            Dim InStr As Integer
+            Dim Pos As Integer
             For Each myChar As Char In Chars
-                InStr = Strings.InStr(folder, myChar, CompareMethod.Binary)
-                If InStr > 0 Then
+                Pos = Strings.InStr(folder, myChar, CompareMethod.Binary)
+                If Pos > 0 Then
                     If Check < 0 Then
-                        Check = InStr
+                        Check = Pos
                     Else
-                        Check = Math.Min(Check, InStr)
+                        Check = Math.Min(Check, Pos)
                     End If
                 End If
             Next
