@@ -89,7 +89,7 @@ Partial Public Class NTC04
                                 Catch ex As Exception
                                     AllOK = False
                                 End Try
-                                nVrtx = CInt(.ReadInt32)
+                                nVrtx = .ReadInt32
                                 ' Nzona is never set True in this method. A record with two or
                                 ' fewer vertices is therefore read through but never added.
                                 If nVrtx <= 2 Then AllOK = AllOK And Nzona
@@ -101,8 +101,8 @@ Partial Public Class NTC04
                                 ' reaches nVrtx. If the file ends partway through a record,
                                 ' nothing is added for it.
                                 i += 1
-                                Dim abs As Double = CDbl(.ReadDouble)
-                                Dim ord As Double = CDbl(.ReadDouble)
+                                Dim abs As Double = .ReadDouble
+                                Dim ord As Double = .ReadDouble
                                 ' The first double goes into the second Verti slot, which
                                 ' FabricEsp fills with latitude.
                                 mVerti(i - 1) = New Verti(ord, abs)
