@@ -166,8 +166,8 @@ Partial Public Class NTC04
             Dim ValDelta As Double
             Dim tamN As Integer
             Dim cont As Integer
-            Dim alf As Short
-            Dim ins As Double
+            Dim kindex As Short
+            Dim TLimite As Double
 
             If Not MyReq.EnPeriodos Then
                 PeriC = Nothing
@@ -205,16 +205,16 @@ Partial Public Class NTC04
             ' lies beyond the last one, adds nothing.
             If MyReq.EnPeriodos Then
                 cont = 0
-                For alf = 0 To 1
-                    ins = If(alf = 0, MyEsp.Ta, MyEsp.Tb)
+                For kindex = 0 To 1
+                    TLimite = If(kindex = 0, MyEsp.Ta, MyEsp.Tb)
                     For i = cont To tamN
                         Select Case Esp(0, i)
-                            Case Is = ins
+                            Case Is = TLimite
                                 cont = i
                                 Exit For
-                            Case Is > ins
-                                PeriC(0) = ins
-                                PeriC(1) = Calcular_Aceleracion(ins)
+                            Case Is > TLimite
+                                PeriC(0) = TLimite
+                                PeriC(1) = Calcular_Aceleracion(TLimite)
                                 ' Ta opens the plateau at c, which the grid may skip, so the
                                 ' maximum is checked for the inserted point too.
                                 If PeriC(1) > MyEsp.ValorMax Then MyEsp.ValorMax = PeriC(1)
