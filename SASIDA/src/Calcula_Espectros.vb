@@ -238,13 +238,13 @@ Public Class Calcula_Espectros
                     With NTC04Esp
                         ' The zone found by coordinates is reused to build the factor spectra by
                         ' zone rather than by coordinates.
-                        Dim nIdeal As NTC04.Esp.eZona = .Zona
+                        Dim nZona As NTC04.Esp.eZona = .Zona
 
                         MResult(9, 0) = "Zona"
-                        MResult(9, 1) = nIdeal.ToString
+                        MResult(9, 1) = nZona.ToString
 
                         For Indice = 0 To MGrafC.Length - 1
-                            NTC04Esp = NTC_04.FabricEsp(nIdeal, ED.Vector, NTC04.Esp.Grupo.B, Q(Indice), NTC04.Esp.Regularidad.Regular, True)
+                            NTC04Esp = NTC_04.FabricEsp(nZona, ED.Vector, NTC04.Esp.Grupo.B, Q(Indice), NTC04.Esp.Regularidad.Regular, True)
 
                             MGrafC(Indice).FillChartInvoke(NTC04Esp.Get_Esp(), 2, EjeProp.X_MaxIsAuto, EjeProp.X_Max, True, NTC_16.VMax, EjeProp.Y_StepIsFijo)
                         Next
