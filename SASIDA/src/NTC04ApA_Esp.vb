@@ -254,7 +254,7 @@ Public Class NTC04ApA_Esp
         If Temp < MyReq.vVector.Max Then i += 1
 
         Dim Espectro(1, i) As Double
-        Using T2 As New KahamSum.KahamSum
+        Using Suma As New KahamSum.KahamSum
             ' -1 is below every ordinate, since each is floored at amin, so the first point always
             ' sets the maximum.
             MyEsp.ValorMax = -1
@@ -263,7 +263,7 @@ Public Class NTC04ApA_Esp
                 Espectro(0, j) = Temp
                 Espectro(1, j) = Calcular_Aceleracion(Temp, Q)
                 If Espectro(1, j) > MyEsp.ValorMax Then MyEsp.ValorMax = Espectro(1, j)
-                Temp = T2.KSuma(Temp, MyReq.vVector.UnidadMayor)
+                Temp = Suma.KSuma(Temp, MyReq.vVector.UnidadMayor)
             Next
         End Using
 

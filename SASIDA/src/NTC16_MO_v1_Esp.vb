@@ -45,7 +45,7 @@ Public Class NTC16_MO_v1_Esp
                    Optional ByVal TipoEst As Grupo = Grupo.B, Optional ByVal Q As Single = 1, Optional ByVal LaRegularida As Regularidad = Regularidad.Regular, _
                    Optional ByVal CalcularR As Boolean = False, Optional k1_of_R As Single = 0, _
                    Optional ByVal ForzarTC As Boolean = False)
-        Dim Temp(,) As Double = Nothing
+        Dim EpuMax(,) As Double = Nothing
         Dim Result As NorvaDex.ParametrosEspectro
         MotorEsp = UsingNorvaDex
 
@@ -64,9 +64,9 @@ Public Class NTC16_MO_v1_Esp
             .ForzarPeriodosC = ForzarTC
             MotorEsp.IncluirMallas(IncluirMallas)
             ' MyEsp.Ts is assigned nowhere else in this class. A 0 left in it reads back as 0.49.
-            Result = MotorEsp.SeleccionParam_2016v1(.Longitud, .Latitud, MyReq.k1, .FImportancia, .FRegularidad, MyEsp.Ts, Temp, True)
-            ' FactoryEPU yields Nothing unless Temp is a two-row array with columns.
-            MyEsp.EPU = FactoryEPU(Temp)
+            Result = MotorEsp.SeleccionParam_2016v1(.Longitud, .Latitud, MyReq.k1, .FImportancia, .FRegularidad, MyEsp.Ts, EpuMax, True)
+            ' FactoryEPU yields Nothing unless EpuMax is a two-row array with columns.
+            MyEsp.EPU = FactoryEPU(EpuMax)
             With Result
                 Me.a0 = .A0
                 Me.c = .C
@@ -94,12 +94,12 @@ Public Class NTC16_MO_v1_Esp
     ''' </summary>
     Function GetParam(ByVal theparam As Parametro, ByVal InLongitud As Double, ByVal InLatitud As Double) As Double
         Dim Param As NorvaDex.ParametrosEspectro
-        Dim inputFS As Double
+        Dim returnTs As Double
         With MotorEsp
             Dim inputK1 As Double = 0
-            Dim inputQ As Double = 1
-            Dim inputRatio As Double = 1
-            Param = .SeleccionParam_2016v1(InLongitud, InLatitud, inputK1, inputQ, inputRatio, inputFS, Nothing, False)
+            Dim inputImportancia As Double = 1
+            Dim inputIrregular As Double = 1
+            Param = .SeleccionParam_2016v1(InLongitud, InLatitud, inputK1, inputImportancia, inputIrregular, returnTs, Nothing, False)
         End With
         Select Case theparam
             Case Parametro.a0
@@ -113,9 +113,9 @@ Public Class NTC16_MO_v1_Esp
             Case Parametro.Tb
                 Return Param.Tb
         End Select
-        ' Parametro.Ts falls through to here and returns inputFS after the engine call, with no 0
+        ' Parametro.Ts falls through to here and returns returnTs after the engine call, with no 0
         ' to 0.49 substitution.
-        Return inputFS
+        Return returnTs
     End Function
 
     ''' <summary>
@@ -421,7 +421,7 @@ Public Class NTC16_MO_v1_Esp
         If temp < MyReq.vVector.Max Then i += 1
 
         Dim Espectro(1, i) As Double
-        Using T2 As New KahamSum.KahamSum
+        Using Suma As New KahamSum.KahamSum
             If Not ElasticoPuro Then MyEsp.ValorMax = -1
             temp = MyReq.vVector.Min
             For j As Integer = 0 To i
@@ -439,7 +439,7 @@ Public Class NTC16_MO_v1_Esp
                     If Espectro(1, j) < amin Then Espectro(1, j) = amin
                     If Espectro(1, j) > MyEsp.ValorMax Then MyEsp.ValorMax = Espectro(1, j)
                 End If
-                temp = T2.KSuma(temp, MyReq.vVector.UnidadMayor)
+                temp = Suma.KSuma(temp, MyReq.vVector.UnidadMayor)
             Next
         End Using
 
