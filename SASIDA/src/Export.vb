@@ -283,8 +283,7 @@ Public Class Export
                 .Filter = FileFilter(formato)
                 ' EspName is the suggested name; cancelling returns Nothing.
                 .FileName = EspName
-                Dim dlgresult As DialogResult = .ShowDialog()
-                If dlgresult = DialogResult.OK Then
+                If .ShowDialog() = DialogResult.OK Then
                     SaveInFile = .FileName
                 Else
                     SaveInFile = Nothing
@@ -870,16 +869,15 @@ Public Class Export
         ' Every metadata line and the table header start with "$"; data rows have no prefix, so
         ' the first field tells the two apart.
         Dim _separator As String = "$"
-        ' _newline holds the field delimiter (tab or comma) placed between values, not a line
-        ' break; WriteLine ends each line.
-        Dim _newline As String
+        ' The field delimiter (tab or comma) placed between values; WriteLine ends each line.
+        Dim _delimiter As String
         Select Case tipoFormato
             Case exportFormat.TabTXT
-                _newline = vbTab
+                _delimiter = vbTab
             Case exportFormat.CSV
-                _newline = ","
+                _delimiter = ","
             Case Else
-                _newline = Nothing
+                _delimiter = Nothing
                 errorNumber = exportError.GeneralError
         End Select
         With factorSismo
@@ -897,42 +895,42 @@ Public Class Export
         Try
             With inFile
                 'Población del archivo
-                .WriteLine(_separator & _newline & _programName)
+                .WriteLine(_separator & _delimiter & _programName)
                 If direccion <> Nothing Then
                     ' Only the site line is quoted for CSV, so commas in the address stay in one
                     ' field. Latitude, longitude, factor and parameter texts are written unquoted.
                     If tipoFormato = exportFormat.CSV Then
-                        .WriteLine(_separator & _newline & """Espectro " & tipoEspectro & " para el sitio: " & direccion & ".""")
+                        .WriteLine(_separator & _delimiter & """Espectro " & tipoEspectro & " para el sitio: " & direccion & ".""")
                     Else
-                        .WriteLine(_separator & _newline & "Espectro " & tipoEspectro & " para el sitio: " & direccion & ".")
+                        .WriteLine(_separator & _delimiter & "Espectro " & tipoEspectro & " para el sitio: " & direccion & ".")
                     End If
                 Else
-                    .WriteLine(_separator & _newline & "Espectro " & tipoEspectro & " para las coordenadas indicadas.")
+                    .WriteLine(_separator & _delimiter & "Espectro " & tipoEspectro & " para las coordenadas indicadas.")
                 End If
-                .WriteLine(_separator & _newline & "Coordenadas")
-                .WriteLine(_separator & _newline & "Latitud:" & _newline & latitud)
-                .WriteLine(_separator & _newline & "Longitud:" & _newline & lontigud)
+                .WriteLine(_separator & _delimiter & "Coordenadas")
+                .WriteLine(_separator & _delimiter & "Latitud:" & _delimiter & latitud)
+                .WriteLine(_separator & _delimiter & "Longitud:" & _delimiter & lontigud)
                 If factorSismo.TipoDeEspectro = Espectro.tipoEspectro.DeDiseño Then
-                    .WriteLine(_separator & _newline)
-                    .WriteLine(_separator & _newline & "Factores sísmicos")
+                    .WriteLine(_separator & _delimiter)
+                    .WriteLine(_separator & _delimiter & "Factores sísmicos")
                     For i As Integer = 0 To factorSismo.Count - 1
-                        .WriteLine(_separator & _newline & factorSismo.ItemTitle(i) & _newline & factorSismo.ItemValue(i))
+                        .WriteLine(_separator & _delimiter & factorSismo.ItemTitle(i) & _delimiter & factorSismo.ItemValue(i))
                     Next
                 End If
-                .WriteLine(_separator & _newline)
-                .WriteLine(_separator & _newline & "Parámetros sísmicos")
+                .WriteLine(_separator & _delimiter)
+                .WriteLine(_separator & _delimiter & "Parámetros sísmicos")
                 Dim item As ParamSismicos.paramItem
                 For Each item In paramSismo.Items
-                    .WriteLine(_separator & _newline & item.Name & _newline & item.Value & _newline & item.Unidad)
+                    .WriteLine(_separator & _delimiter & item.Name & _delimiter & item.Value & _delimiter & item.Unidad)
                 Next
                 ' Same text as the PDF footer.
-                .WriteLine(_separator & _newline & _programAbrev & "v" & _programVersion & "m" & Malla)
-                .WriteLine(_separator & _newline)
-                .WriteLine(_separator & "T [s]" & _newline & "a")
+                .WriteLine(_separator & _delimiter & _programAbrev & "v" & _programVersion & "m" & Malla)
+                .WriteLine(_separator & _delimiter)
+                .WriteLine(_separator & "T [s]" & _delimiter & "a")
                 ' MData must not be Nothing here: UBound throws, the format's error code is
                 ' returned, and the lines already written stay in the file.
                 For n As Integer = 0 To UBound(MData, 1)
-                    .WriteLine(MData(n, 0) & _newline & MData(n, 1))
+                    .WriteLine(MData(n, 0) & _delimiter & MData(n, 1))
                 Next
             End With
         Catch ex As Exception
